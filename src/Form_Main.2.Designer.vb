@@ -1,0 +1,54 @@
+Partial Class Form_Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Button_Balance As System.Windows.Forms.Button
+    Friend WithEvents Tab_Ware As System.Windows.Forms.TabControl
+    Friend WithEvents Page_WareInfo As System.Windows.Forms.TabPage
+    Friend WithEvents Page_WareUniverse As System.Windows.Forms.TabPage
+    Friend WithEvents Label_MapWare As System.Windows.Forms.Label
+    Friend WithEvents Panel_MapWare As System.Windows.Forms.Panel
+    Friend WithEvents Button_MapWare_Back As System.Windows.Forms.Button
+    Friend WithEvents Panel_UniverseWare As System.Windows.Forms.Panel
+    Friend WithEvents Label_MapWare_Description As System.Windows.Forms.Label
+    Friend WithEvents TimeSelector_Ware As XRB.TimeSelector
+    Friend WithEvents Label_LegendWare As System.Windows.Forms.Label
+    Friend WithEvents Group_Ware As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Check_WithUserStations_Ware As System.Windows.Forms.CheckBox
+    Friend WithEvents Check_WithNPCStations_Ware As System.Windows.Forms.CheckBox
+    Friend WithEvents Label_MapWare_Resources As System.Windows.Forms.Label
+    Friend WithEvents Panel_ComplexSelector As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Combo_Complex As System.Windows.Forms.ComboBox
+    Friend WithEvents Button_Copy As System.Windows.Forms.Button
+    Friend WithEvents Button_Cut As System.Windows.Forms.Button
+    Friend WithEvents Button_Paste As System.Windows.Forms.Button
+    Friend WithEvents Button_NewComplex As System.Windows.Forms.Button
+    Friend WithEvents Button_LoadComplex As System.Windows.Forms.Button
+    Friend WithEvents Button_CloseComplex As System.Windows.Forms.Button
+    Friend WithEvents Button_SaveComplex As System.Windows.Forms.Button
+    Friend WithEvents Button_SaveAsComplex As System.Windows.Forms.Button
+    Friend WithEvents Button_Import As System.Windows.Forms.Button
+    Friend WithEvents ImageList_Buttons As System.Windows.Forms.ImageList
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Button_StageA1 As System.Windows.Forms.Button
+    Friend WithEvents Button_StagesAll As System.Windows.Forms.Button
+    Friend WithEvents SystemBalance As XRB.SystemBalancePage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Button_UniverseProperty As System.Windows.Forms.Button
+    Friend WithEvents Button_UniverseSave As System.Windows.Forms.Button
+    Friend WithEvents Button_UniverseClose As System.Windows.Forms.Button
+    Friend WithEvents Button_UniverseLoad As System.Windows.Forms.Button
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Combo_Universe As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Button_UniverseNew As System.Windows.Forms.Button
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents ButtonBuildTable As System.Windows.Forms.Button
+    Friend WithEvents ButtonShipLoading As System.Windows.Forms.Button
+    Friend WithEvents GroupSearchSpecialists As System.Windows.Forms.GroupBox
+    Friend WithEvents Check_SearchSpecialist As System.Windows.Forms.CheckBox
+    Friend WithEvents Combo_Specialists As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel_SearchSeparator As System.Windows.Forms.Panel
+    Friend WithEvents Button_Specialists As System.Windows.Forms.Button
+End Class
