@@ -80,7 +80,7 @@ Partial Module xr
                                 Builder.Buildmodule.Stations.Add(New xr_station With {.Id = XPath},
                                                                                XPath
                                                                                )
-                                With Builder.Buildmodule.Item(XPath)
+                                With Builder.Buildmodule.Stations(XPath)
                                     .Id = XPath
                                     .Builder = Builder.Id
                                     ' Only refs added in this call are returned, so a caller can

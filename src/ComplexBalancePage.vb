@@ -45,7 +45,7 @@ Public Class ComplexBalancePage
     Private Sub SetComplexTimes()
         If IsNothing(mComplex) Then Exit Sub
 
-        TimeSelector.SetTimes(-1, "", mHourText, 0, "", -1, mCycleText & " (" & FormatTime(mComplex.ProductionTime) & ")")
+        TimeSelector.SetTimes(-1, "", mHourText, mComplex.ProductionTime, mCycleText & " (" & FormatTime(mComplex.ProductionTime) & ")", -1)
 
     End Sub
 

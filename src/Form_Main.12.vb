@@ -382,7 +382,7 @@ Partial Public Class Form_Main
                     System_Balance(SelectedComplex, this_sector)
                 ElseIf TypeOf SystemBalance.UniverseItem Is xr_universe_zone Then
                     Dim this_key As String = SystemBalance.UniverseItem.Key
-                    Dim this_zone As xr_universe_zone = Galaxy.Zone(this_key)
+                    Dim this_zone As xr_universe_zone = Galaxy.GetZoneByConnection(this_key)
                     System_Balance(SelectedComplex, this_zone)
                 End If
             Else

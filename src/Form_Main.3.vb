@@ -188,7 +188,7 @@ Partial Public Class Form_Main
 
             ElseIf TypeOf sender Is xr_universe_zone Then
 
-                Dim _Zone As xr_universe_zone = Galaxy.Zones(sender.Key)
+                Dim _Zone As xr_universe_zone = Galaxy.GetZoneByConnection(sender.Key)
 
                 SelectedStation = Nothing
                 System_Balance(ComplexTree.Complex, _Zone)
@@ -843,7 +843,7 @@ Partial Public Class Form_Main
                 Dim destcluster As xr_universe_cluster = Galaxy.Clusters(dest.Cluster)
                 Dim X1 As Single = (destcluster.Position.X - CenterX) / RangeScale
                 Dim Y1 As Single = 0
-                If Map_VerticalAxis = Map_Vertical.XZ Then
+                If Map_VerticalAxis = VerticalAxis.XZ Then
                     ' Screen Y grows downward, so the world coordinate is negated to put larger
                     ' values higher on the map.
                     Y1 = -(destcluster.Position.Z - CenterZ) / RangeScale
@@ -876,7 +876,7 @@ Partial Public Class Form_Main
 
             Dim X As Single = (Cluster.Position.X - CenterX) / RangeScale
             Dim Y As Single = 0
-            If Map_VerticalAxis = Map_Vertical.XZ Then
+            If Map_VerticalAxis = VerticalAxis.XZ Then
                 Y = -(Cluster.Position.Z - CenterZ) / RangeScale
             Else
                 Y = -(Cluster.Position.Y - CenterY) / RangeScale

@@ -363,7 +363,7 @@ Partial Public Class Form_Main
             'Ziehen der Verbindungslinien
             For Each ConUni_Highway As xr_universe_highway In Sector.HighWays
                 Dim ObenConUni_PoinIntArray() As PointF = Nothing
-                Dim ObenConUni_PoinIntJ As Integer = -1
+                Dim ConObenUni_PoinIntJ As Integer = -1
 
                 ' A highway without EntryPoint lies inside the sector. Its points are taken as
                 ' sector coordinates and only shifted by the sector centre.

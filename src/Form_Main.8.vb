@@ -8,7 +8,6 @@ Partial Public Class Form_Main
     '│ Finished // Objets WareMap                                                 │
     '└────────────────────────────────────────────────────────────────────────────┘
 
-    Public Overridable Property SelectedUniverse As user_universe
 
     Private Sub Universe_Map_Panel_Paint(sender As System.Object, e As PaintEventArgs) Handles Universe_Map_Panel.Paint
         ' Paint events can arrive before the form has finished loading its data; nothing is drawn

@@ -28,6 +28,27 @@ Partial Public Class Form_Main
 
     '==========================================================================================
 
+    Public Enum VerticalAxis
+        Axis_Z = 0
+        Axis_Y = 1
+        Z = Axis_Z
+        XZ = Axis_Z
+    End Enum
+    Public Enum Map_Views
+        Galaxy
+        Cluster
+        Sector
+        Zone
+    End Enum
+    Public Structure Map_Selected_View
+        Public ClusterKey As String
+        Public SectorKey As String
+        Public ZoneKey As String
+    End Structure
+    Public Structure STRUCT_Mouse_MapDx
+        Public X, Y, DX, DY, PX, PY As Integer
+    End Structure
+
     'Ware Universe Map VARiables
     Private WareMap_VerticalAxis As VerticalAxis = VerticalAxis.Axis_Z
     ''' <summary>

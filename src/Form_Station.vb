@@ -118,7 +118,7 @@ Public Class Form_Station
         End If
 
         Id_Zone = mStation.Zone.Key
-        Zone = Form_Main.SelectedUniverse.Galaxy.Zones.Item(Id_Zone)
+        Zone = Form_Main.SelectedUniverse.Galaxy.GetZoneByConnection(Id_Zone)
 
         mIsStandartGalaxy = Form_Main.SelectedUniverse.Galaxy.IsStandartGalaxy
 

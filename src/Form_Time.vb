@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 Public Class Form_Time
-    Private myTime As Integer = user_interface.UserTime()
+    Private myTime As Integer = user_interface.UserTime
 
     Private Sub Form_Time_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Font = SystemFonts.DialogFont()

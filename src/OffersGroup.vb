@@ -2,6 +2,10 @@ Option Explicit On
 Option Strict On
 
 Public Class OffersGroup
+    Public Enum BuySell
+        Buy = 0
+        Sell = 1
+    End Enum
     Dim mIsCollapsed As Boolean = False
     Dim mExpandedHeight As Integer = 0
     Dim mCollapsedHeight As Integer = 0

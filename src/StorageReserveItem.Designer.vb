@@ -24,11 +24,11 @@ Partial Class StorageReserveItem
     Private Sub InitializeComponent()
         Me.PanelCaption = New System.Windows.Forms.Panel()
         Me.LabelCaption = New System.Windows.Forms.Label()
-        Me.VSeparator2 = New xn.VSeparator()
+        Me.VSeparator2 = New XRB.VSeparator()
         Me.LabelAmount = New System.Windows.Forms.Label()
-        Me.VSeparator1 = New xn.VSeparator()
+        Me.VSeparator1 = New XRB.VSeparator()
         Me.LabelReserve = New System.Windows.Forms.Label()
-        Me.HSeparator1 = New xn.HSeparator()
+        Me.HSeparator1 = New XRB.HSeparator()
         Me.PanelCaption.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -121,10 +121,10 @@ Partial Class StorageReserveItem
     End Sub
     Friend WithEvents PanelCaption As System.Windows.Forms.Panel
     Friend WithEvents LabelCaption As System.Windows.Forms.Label
-    Friend WithEvents VSeparator2 As xn.VSeparator
+    Friend WithEvents VSeparator2 As XRB.VSeparator
     Friend WithEvents LabelAmount As System.Windows.Forms.Label
-    Friend WithEvents VSeparator1 As xn.VSeparator
+    Friend WithEvents VSeparator1 As XRB.VSeparator
     Friend WithEvents LabelReserve As System.Windows.Forms.Label
-    Friend WithEvents HSeparator1 As xn.HSeparator
+    Friend WithEvents HSeparator1 As XRB.HSeparator
 
 End Class

@@ -26,12 +26,12 @@ Partial Class StoragesReserveItem
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(StoragesReserveItem))
         Me.PanelCaption = New System.Windows.Forms.Panel()
         Me.LabelCaption = New System.Windows.Forms.Label()
-        Me.VSeparator2 = New xn.VSeparator()
+        Me.VSeparator2 = New XRB.VSeparator()
         Me.LabelAmount = New System.Windows.Forms.Label()
-        Me.VSeparator1 = New xn.VSeparator()
+        Me.VSeparator1 = New XRB.VSeparator()
         Me.LabelReserve = New System.Windows.Forms.Label()
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
-        Me.HSeparator1 = New xn.HSeparator()
+        Me.HSeparator1 = New XRB.HSeparator()
         Me.PanelCaption.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -134,11 +134,11 @@ Partial Class StoragesReserveItem
     End Sub
     Friend WithEvents PanelCaption As System.Windows.Forms.Panel
     Friend WithEvents LabelCaption As System.Windows.Forms.Label
-    Friend WithEvents VSeparator2 As xn.VSeparator
+    Friend WithEvents VSeparator2 As XRB.VSeparator
     Friend WithEvents LabelAmount As System.Windows.Forms.Label
-    Friend WithEvents VSeparator1 As xn.VSeparator
+    Friend WithEvents VSeparator1 As XRB.VSeparator
     Friend WithEvents LabelReserve As System.Windows.Forms.Label
-    Friend WithEvents HSeparator1 As xn.HSeparator
+    Friend WithEvents HSeparator1 As XRB.HSeparator
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
 
 End Class

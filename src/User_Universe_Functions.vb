@@ -257,7 +257,7 @@ Partial Module user
             If UserStations = True AndAlso Form_Main.SelectedComplex Is Nothing = False Then
                 ' If the complex holds nothing for this zone, Stations is Nothing and no user
                 ' station is counted.
-                Dim Stations As Collection = Form_Main.SelectedComplex.Item(Zone.Key)
+                Dim Stations As Collection = Form_Main.SelectedComplex.StationsByZone(Zone.Key)
                 If Stations Is Nothing = False Then
                     For Each Station In Stations
                         ' Only stations marked as used and existing contribute. Planned but unused

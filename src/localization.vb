@@ -73,20 +73,20 @@ Public Class localization
             Else
                 lastClosedBracketPosition = InStrRev(LocalizationString, "]")
                 If Not lastClosedBracketPosition = Len(LocalizationString) Then
-                    rest = Mid(LocalizationString, lastClosedBracketPosition + 1, Len(LocalizationString) - lastClosedBracketPosition)
+                    rest = Strings.Mid(LocalizationString, lastClosedBracketPosition + 1, Len(LocalizationString) - lastClosedBracketPosition)
                 End If
             End If
 
             ' Takes the text between the first character and the last "]"; anything after that "]"
             ' is already held in rest.
-            result = Mid(Trim(LocalizationString), 2, lastClosedBracketPosition - 2)
+            result = Strings.Mid(Trim(LocalizationString), 2, lastClosedBracketPosition - 2)
             pos = InStr(result, ",")
             If pos = 0 Then
                 Return LocalizationString
             End If
 
-            Dim pageId As String = Trim(Mid(result, 1, pos - 1))
-            Dim textId As String = Trim(Mid(result, pos + 1, Len(result)))
+            Dim pageId As String = Trim(Strings.Mid(result, 1, pos - 1))
+            Dim textId As String = Trim(Strings.Mid(result, pos + 1, Len(result)))
             If result = "" Then Return LocalizationString
 
             result = Text(pageId, textId)
@@ -97,8 +97,8 @@ Public Class localization
             If InStr(result, "[") > 0 Then
                 Do While InStr(result, "]") > 0
                     pos = InStr(result, "]")
-                    words = words & " " & xr.Get_Lang(Mid(result, 1, pos))
-                    result = Mid(result, pos + 1, Len(result))
+                    words = words & " " & xr.Get_Lang(Strings.Mid(result, 1, pos))
+                    result = Strings.Mid(result, pos + 1, Len(result))
                 Loop
                 result = Trim(words)
             End If

@@ -26,6 +26,8 @@ Public Class user_fabric
         WaitingForResources
         WaitingForStorages
         NotWorking
+        None
+        Calculating
     End Enum
 
     Public Property State() As ProductionState

@@ -62,6 +62,12 @@ Public Class user_sequence
         End Get
     End Property
 
+    Default Public ReadOnly Property Stage(ByVal Index As Integer) As user_stage
+        Get
+            Return Stages(Index)
+        End Get
+    End Property
+
 
     ' ************************************************************************************************
     Private mStation As user_station = Nothing        ' Link to Parent Station

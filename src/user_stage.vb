@@ -763,7 +763,7 @@ Public Class user_stage
 
                 For Each xrResourceWare As xr_ware_resource In xrResources
                     Dim xrStation As xr_station = Nothing
-                    If Me.Sequence IsNot Nothing Then xrStation = Me.Sequence.Station
+                    If Me.Sequence IsNot Nothing Then xrStation = user.Station_GetById(Me.Sequence.Station.Id)
 
                     Dim bolAdded As Boolean = False
 

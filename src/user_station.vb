@@ -270,27 +270,27 @@ Public Class user_station
     ''' <summary>
     ''' The Id match here is case-sensitive, unlike Specialist.
     ''' </summary>
-    Public ReadOnly Property Sequences(ByVal Id As String) As user_sequence
+    Default Public ReadOnly Property Sequence(ByVal Id As String) As user_sequence
         Get
             For Each tmpSequence As user_sequence In mSequences
                 If tmpSequence.Id = Id Then
-                    Sequences = tmpSequence
+                    Sequence = tmpSequence
                     Exit Property
                 End If
             Next
-            Sequences = Nothing
+            Sequence = Nothing
         End Get
     End Property
 
     ''' <summary>
     ''' The index is 1-based, and an index out of range gives Nothing.
     ''' </summary>
-    Public ReadOnly Property Sequences(ByVal Index As Integer) As user_sequence
+    Default Public ReadOnly Property Sequence(ByVal Index As Integer) As user_sequence
         Get
             If Index > 0 And Index <= mSequences.Count Then
-                Sequences = mSequences(Index)
+                Sequence = mSequences(Index)
             Else
-                Sequences = Nothing
+                Sequence = Nothing
             End If
         End Get
     End Property
@@ -499,7 +499,7 @@ Public Class user_station
                     Dim bRet As Boolean = False
                     For Each stationSequence As user_sequence In mSequences
                         For Each stationStage As user_stage In stationSequence.Stages
-                            If stationStage.Used <> stationComplex.Sequences(stationSequence.Id)(stationStage.Index).Used Then
+                            If stationStage.Used <> stationComplex.Sequence(stationSequence.Id)(stationStage.Index).Used Then
                                 bRet = True
                                 Exit For
                             End If
@@ -3463,8 +3463,8 @@ Public Class user_station
         Do
             tmpPos = InStr(tmpWaresIdCollection, " ")
             If tmpPos > 0 Then
-                tmpWaresId = Mid(tmpWaresIdCollection, 1, tmpPos - 1)
-                tmpWaresIdCollection = Mid(tmpWaresIdCollection, tmpPos + 1)
+                tmpWaresId = Strings.Mid(tmpWaresIdCollection, 1, tmpPos - 1)
+                tmpWaresIdCollection = Strings.Mid(tmpWaresIdCollection, tmpPos + 1)
             Else
                 tmpWaresId = tmpWaresIdCollection
                 tmpWaresIdCollection = ""
@@ -3503,8 +3503,8 @@ Public Class user_station
         Do
             tmpPos = InStr(tmpWaresIdCollection, " ")
             If tmpPos > 0 Then
-                tmpWaresId = Mid(tmpWaresIdCollection, 1, tmpPos - 1)
-                tmpWaresIdCollection = Mid(tmpWaresIdCollection, tmpPos + 1)
+                tmpWaresId = Strings.Mid(tmpWaresIdCollection, 1, tmpPos - 1)
+                tmpWaresIdCollection = Strings.Mid(tmpWaresIdCollection, tmpPos + 1)
             Else
                 tmpWaresId = tmpWaresIdCollection
                 tmpWaresIdCollection = ""
@@ -3540,8 +3540,8 @@ Public Class user_station
         Do
             tmpPos = InStr(tmpWaresIdCollection, " ")
             If tmpPos > 0 Then
-                tmpWaresId = Mid(tmpWaresIdCollection, 1, tmpPos - 1)
-                tmpWaresIdCollection = Mid(tmpWaresIdCollection, tmpPos + 1)
+                tmpWaresId = Strings.Mid(tmpWaresIdCollection, 1, tmpPos - 1)
+                tmpWaresIdCollection = Strings.Mid(tmpWaresIdCollection, tmpPos + 1)
             Else
                 tmpWaresId = tmpWaresIdCollection
                 tmpWaresIdCollection = ""

@@ -182,6 +182,18 @@ Public Class xr_ware
         End Get
     End Property
 
+    Default Public ReadOnly Property Item(ByVal Method As String) As xr_ware_production
+        Get
+            Return Productions(Method)
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As xr_ware_production
+        Get
+            Return mProductions(Index)
+        End Get
+    End Property
+
     Public Property Component As xr_ware_component
         Get
             Return mComponent
@@ -523,7 +535,7 @@ Public Class xr_ware_production
     ''' Linear search in which the first resource for that ware wins; returns Nothing if the ware is
     ''' not an input.
     ''' </summary>
-    Public ReadOnly Property Primary(ByVal WareId As String) As xr_ware_resource
+    Default Public ReadOnly Property Item(ByVal WareId As String) As xr_ware_resource
         Get
             For Each r As xr_ware_resource In mPrimary
                 If r.Ware = WareId Then Return r
@@ -536,7 +548,7 @@ Public Class xr_ware_production
     ''' Index is 1-based, like Collection, and any value outside 1..Count returns Nothing instead of
     ''' raising.
     ''' </summary>
-    Public ReadOnly Property Primary(ByVal Index As Integer) As xr_ware_resource
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As xr_ware_resource
         Get
             Dim res As xr_ware_resource = Nothing
             If Index > 0 And Index <= mPrimary.Count Then

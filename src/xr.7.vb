@@ -449,7 +449,7 @@ Partial Module xr
                                                                                                     station.Zone_For_NPC_Station = z
                                                                                                     ' The first stage of sequence A is always marked,
                                                                                                     ' whether or not any plan names it.
-                                                                                                    station.Item("A").Item(1).Used = True
+                                                                                                    station.Sequence("A").Stage(1).Used = True
                                                                                                     Do
                                                                                                         objXMLPart.Read()
 
@@ -474,7 +474,7 @@ Partial Module xr
                                                                                                                         ' itself.
                                                                                                                         If stg > 1 Then
                                                                                                                             For i2 As Integer = stg To 1 Step -1
-                                                                                                                                station(seq).Item(i2).Used = True
+                                                                                                                                station.Sequence(seq).Stage(i2).Used = True
                                                                                                                             Next
                                                                                                                         End If
                                                                                                                     End If

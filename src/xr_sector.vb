@@ -47,7 +47,7 @@ Public Class xr_sequence
   ''' <summary>
   ''' Exact, case-sensitive match on the stage id. Returns the first hit, otherwise Nothing.
   ''' </summary>
-  Public ReadOnly Property Stages(ByVal StageId As String) As xr_stage
+  Default Public ReadOnly Property Item(ByVal StageId As String) As xr_stage
 
     Get
       For Each myStage As xr_stage In mStages
@@ -154,7 +154,7 @@ Public Class xr_stage
   ''' <summary>
   ''' Unlike SearchConnection, this match on Connection is case-sensitive.
   ''' </summary>
-  Public ReadOnly Property Components(ByVal Key As String) As xr_component
+  Default Public ReadOnly Property Item(ByVal Key As String) As xr_component
     Get
       If Not mComponents Is Nothing Then
         For Each MyComponent As xr_component In mComponents
@@ -167,7 +167,7 @@ Public Class xr_stage
     End Get
   End Property
 
-  Public ReadOnly Property Components(ByVal Index As Integer) As xr_component
+  Default Public ReadOnly Property Item(ByVal Index As Integer) As xr_component
     Get
       ' 1-based. An index outside 1 to Count raises an error.
       Return mComponents.Item(Index)

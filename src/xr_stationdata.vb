@@ -97,7 +97,7 @@ Public Class xr_station
   ''' <summary>
   ''' Exact, case-sensitive id match. Returns the first hit or Nothing.
   ''' </summary>
-  Public ReadOnly Property Sequences(ByVal SequenceId As String) As xr_sequence
+  Default Public ReadOnly Property Item(ByVal SequenceId As String) As xr_sequence
     Get
       For Each Sequence As xr_sequence In mSequences
         If Sequence.Id = SequenceId Then
@@ -108,7 +108,7 @@ Public Class xr_station
     End Get
   End Property
 
-  Public ReadOnly Property Sequences(ByVal index As Integer) As xr_sequence
+  Default Public ReadOnly Property Item(ByVal index As Integer) As xr_sequence
     Get
       ' Collection indices are 1-based, so 0 and anything above Count give Nothing.
       If index > 0 And index <= mSequences.Count Then

@@ -288,6 +288,12 @@ Public Class xr_universe_cluster
         End Get
     End Property
 
+    Default Public ReadOnly Property Item(ByVal SectorKey As String) As xr_universe_sector
+        Get
+            Return Sectors(SectorKey)
+        End Get
+    End Property
+
     ''' <summary>
     ''' The result is untyped and is Nothing when no sector Id matches without regard to case.
     ''' </summary>

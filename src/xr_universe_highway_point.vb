@@ -55,7 +55,7 @@ Public Class xr_universe_highway_point
             Dim j As Integer = 0
             j = Len(mPath)
             i = InStrRev(mPath, "/")
-            mKey = Mid(mPath, i + 1, j - i)
+            mKey = Strings.Mid(mPath, i + 1, j - i)
         End Set
     End Property
 
@@ -81,7 +81,7 @@ Public Class xr_universe_highway_point
     Public Function GetZoneByPath() As String
         Dim z As String = ""
         If Len(mPath) Then
-            z = Mid(mPath, InStrRev(mPath, "/") + 1, Len(mPath))
+            z = Strings.Mid(mPath, InStrRev(mPath, "/") + 1, Len(mPath))
         End If
         Return z
     End Function

@@ -30,16 +30,16 @@ Public Class xr_universe_jumpway_destination
             Dim j As Integer = 0
             j = Len(mPath)
             i = InStrRev(mPath, "/")
-            mId = Mid(mPath, i + 1, j - i)
+            mId = Strings.Mid(mPath, i + 1, j - i)
             j = i - 1
             i = InStrRev(Left(mPath, j - 1), "/")
-            mZone = Mid(mPath, i + 1, j - i)
+            mZone = Strings.Mid(mPath, i + 1, j - i)
             j = i - 1
             i = InStrRev(Left(mPath, j - 1), "/")
-            mSector = Mid(mPath, i + 1, j - i)
+            mSector = Strings.Mid(mPath, i + 1, j - i)
             j = i - 1
             i = InStrRev(Left(mPath, j - 1), "/")
-            mCluster = Mid(mPath, i + 1, j - i)
+            mCluster = Strings.Mid(mPath, i + 1, j - i)
         End Set
     End Property
 

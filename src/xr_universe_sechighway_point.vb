@@ -68,10 +68,10 @@ Public Class xr_universe_sechighway_point
             Dim j As Integer = 0
             j = Len(mPath)
             i = InStrRev(mPath, "/")
-            mKey = Mid(mPath, i + 1, j - i)
+            mKey = Strings.Mid(mPath, i + 1, j - i)
             j = i - 1
             i = InStrRev(Left(mPath, j - 1), "/")
-            mSector = Mid(mPath, i + 1, j - i)
+            mSector = Strings.Mid(mPath, i + 1, j - i)
         End Set
     End Property
 

@@ -256,6 +256,12 @@ Public Class xr_universe_sector
         End Get
     End Property
 
+    Default Public ReadOnly Property Item(ByVal Key As String) As xr_universe_zone
+        Get
+            Return Zones(Key)
+        End Get
+    End Property
+
     ReadOnly Property GetZoneById(ByVal ZoneId As String) As xr_universe_zone
         Get
             For Each zone As xr_universe_zone In mZones

@@ -52,7 +52,7 @@ Public Class xr_universe_zone
             If Not (complex Is Nothing) Then
                 ' The complex's zone entries are keyed by this zone's Key. A missing entry is
                 ' handled as Nothing.
-                If Not (complex.Zones(CType(mKey, String)) Is Nothing) Then
+                If Not (complex.StationsByZone(CType(mKey, String)) Is Nothing) Then
                     Return True
                 End If
             End If
@@ -67,7 +67,7 @@ Public Class xr_universe_zone
         Get
             Dim complex As user_complex = Form_Main.SelectedComplex
             If Not (complex Is Nothing) Then
-                Return complex.Zones(CType(mKey, String))
+                Return complex.StationsByZone(CType(mKey, String))
             End If
             Return Nothing
         End Get
@@ -80,7 +80,7 @@ Public Class xr_universe_zone
         Get
             Dim complex As user_complex = Form_Main.SelectedComplex
             If Not (complex Is Nothing) Then
-                Dim zone As Collection = complex.Zones(CType(mKey, String))
+                Dim zone As Collection = complex.StationsByZone(CType(mKey, String))
                 If Not (zone Is Nothing) Then
                     For Each station As user_station In zone
                         If station.Exists Then Return True
@@ -94,7 +94,7 @@ Public Class xr_universe_zone
         Get
             Dim complex As user_complex = Form_Main.SelectedComplex
             If Not (complex Is Nothing) Then
-                Dim zone As Collection = complex.Zones(CType(mKey, String))
+                Dim zone As Collection = complex.StationsByZone(CType(mKey, String))
                 If Not (zone Is Nothing) Then
                     Return zone.Count
                 End If
@@ -110,7 +110,7 @@ Public Class xr_universe_zone
             Dim sum As Integer = 0
             Dim complex As user_complex = Form_Main.SelectedComplex
             If Not (complex Is Nothing) Then
-                Dim zone As Collection = complex.Zones(CType(mKey, String))
+                Dim zone As Collection = complex.StationsByZone(CType(mKey, String))
                 If Not (zone Is Nothing) Then
                     For Each station As user_station In zone
                         If station.Exists Then sum += 1
@@ -162,7 +162,7 @@ Public Class xr_universe_zone
 
                 Dim complex As user_complex = Form_Main.SelectedComplex
                 If Not (complex Is Nothing) Then
-                    Dim zone As Collection = complex.Zones(CType(mKey, String))
+                    Dim zone As Collection = complex.StationsByZone(CType(mKey, String))
                     If Not (zone Is Nothing) Then
                         sum -= zone.Count
                     End If
