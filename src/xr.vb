@@ -113,9 +113,9 @@ Partial Module xr
         Dim tmp As String = My.Computer.FileSystem.GetTempFileName()
         My.Computer.FileSystem.DeleteFile(tmp)
         ' Get_TempPath makes a temp file only to learn its folder, deletes it, and keeps
-        ' everything before the last backslash. For example, "C:\Temp\tmp12.tmp" gives "C:\Temp"
-        ' with no trailing backslash, so callers add "\name" themselves.
-        Dim pos As Integer = InStrRev(tmp, "\")
+        ' everything before the last path separator. For example, "C:\Temp\tmp12.tmp" gives "C:\Temp"
+        ' with no trailing separator, so callers add "\name" themselves.
+        Dim pos As Integer = InStrRev(tmp, IO.Path.DirectorySeparatorChar)
         If pos > 0 Then
             Return Mid(tmp, 1, pos - 1)
         Else
