@@ -177,7 +177,7 @@ Public Class Form_Import
             SetSaveGameFile()
 
             ' Save path
-            s_Path = Mid(s_temp, 1, InStrRev(s_temp, "\"))
+            s_Path = Mid(s_temp, 1, InStrRev(s_temp, IO.Path.DirectorySeparatorChar))
             ' The folder is kept with its trailing backslash, for example "C:\Saves\game.gz" gives
             ' "C:\Saves\".
             SaveSetting(Application.ProductName, "Folders", "SaveGamePath", s_Path)
@@ -209,12 +209,12 @@ Public Class Form_Import
     End Sub
 
     ''' <summary>
-    ''' InStrRev returns 0 when there is no backslash, so Mid then keeps the whole string.
+    ''' InStrRev returns 0 when there is no separator, so Mid then keeps the whole string.
     ''' </summary>
     Private Sub SetSaveGameFile()
         Dim s_file As String = ImportSettings.SaveGameFile
         ' Remove path
-        s_file = Mid(s_file, InStrRev(s_file, "\") + 1)
+        s_file = Mid(s_file, InStrRev(s_file, IO.Path.DirectorySeparatorChar) + 1)
 
         ' Set file text
         Label_SaveGameFile.Text = s_file

@@ -24,7 +24,7 @@ Public Class Form_LoadingUniverse
 
         Dim t As String
         t = GetSetting(Application.ProductName, "Folders", _
-            "LastSavedPath", "")
+            "LastSavedUniversePath", "")
 
         Dim ofd As New OpenFileDialog
         ofd.Title = Localize.Text("[3,18]...")

@@ -464,7 +464,7 @@ Partial Public Class Form_Main
 								.SectorKey = ""
 								.ZoneKey = ""
 							End With
-							Map_ResetView()
+							WareMap_ResetView()
 							WareMap_View = Map_Views.Cluster
 							Panel_UniverseWare_Paint(sender, Nothing)
 						Case Map_Views.Cluster
@@ -472,7 +472,7 @@ Partial Public Class Form_Main
 								.SectorKey = MyMapObj.Tag.Key
 								.ZoneKey = ""
 							End With
-							Map_ResetView()
+							WareMap_ResetView()
 							WareMap_View = Map_Views.Sector
 							Panel_UniverseWare_Paint(sender, Nothing)
 						Case Map_Views.Sector
@@ -481,7 +481,7 @@ Partial Public Class Form_Main
 								' are ignored.
 								If TypeOf (MyMapObj.Tag) Is xr_universe_zone Then
 									.ZoneKey = MyMapObj.Tag.key
-									Map_ResetView()
+									WareMap_ResetView()
 									WareMap_View = Map_Views.Zone
 									Panel_UniverseWare_Paint(sender, Nothing)
 								End If

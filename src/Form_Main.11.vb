@@ -232,7 +232,7 @@ Partial Public Class Form_Main
                                 ' the region is hit-tested as a disc. A cylinder seen with the Y
                                 ' axis vertical, or a splinetube, counts as soon as its bounding
                                 ' rectangle contains the mouse.
-                                If (selectedRegion.BoundaryClass = "cylinder" And Map_VerticalAxis = VerticalAxis.Axis_Z) Or
+                                If (selectedRegion.BoundaryClass = "cylinder" And WareMap_VerticalAxis = VerticalAxis.Axis_Z) Or
                                    (selectedRegion.BoundaryClass = "sphere") Then
 
                                     Dim location As PointF
@@ -273,7 +273,7 @@ Partial Public Class Form_Main
                                         End If
                                     End If
 
-                                ElseIf (selectedRegion.BoundaryClass = "cylinder" And Map_VerticalAxis = VerticalAxis.Axis_Y) Or
+                                ElseIf (selectedRegion.BoundaryClass = "cylinder" And WareMap_VerticalAxis = VerticalAxis.Axis_Y) Or
                                           (selectedRegion.BoundaryClass = "splinetube") Then
                                     If selectedRegion.Resources.Count > 0 Then
 
@@ -731,7 +731,7 @@ Partial Public Class Form_Main
         End If
     End Sub
 
-    Private Sub Check_WareOffers_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Check_WareOffers_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_WareOffers.CheckedChanged
         ' The preference and the dependent controls are updated even while CanChangeValue is off;
         ' only the repaint is gated. Offer mode turns off the time selector and the all-fabrics
         ' option.
@@ -744,19 +744,19 @@ Partial Public Class Form_Main
         End If
     End Sub
 
-    Private Sub Check_AllFabrics_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Check_AllFabrics_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check_AllFabrics.CheckedChanged
         If user_interface.CanChangeValue Then
             Panel_UniverseWare_Paint(Nothing, Nothing)
         End If
     End Sub
 
-    Private Sub Check_WareReputation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Check_WareReputation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check_WareReputation.CheckedChanged
         If user_interface.CanChangeValue Then
             Panel_UniverseWare_Paint(Nothing, Nothing)
         End If
     End Sub
 
-    Private Sub Combo_OfferFilter_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Combo_OfferFilter_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo_OfferFilter.SelectedIndexChanged
         If user_interface.CanChangeValue Then
             Panel_UniverseWare_Paint(Nothing, Nothing)
         End If

@@ -435,7 +435,9 @@ Partial Public Class Form_Main
                         Exit Sub
                 End Select
             End If
+            CanChangeValue = False
             .Items.RemoveAt(Index)
+            CanChangeValue = True
             ' Closing moves the selection one item up. Closing index 2 selects 1, and closing
             ' index 0 leaves the combo with no selection (-1).
             .SelectedIndex = Index - 1
@@ -450,10 +452,10 @@ Partial Public Class Form_Main
             If i > -1 Then
                 ' Removing and reinserting the same item makes the combo redraw its text, for
                 ' example after a rename. The item is then reselected with CanChangeValue False,
-                ' so the full refresh does not run.
+                ' so the full refresh does not run (Mono raises it on the removal too).
+                CanChangeValue = False
                 .Items.RemoveAt(i)
                 .Items.Insert(i, universe)
-                CanChangeValue = False
                 .SelectedIndex = .Items.IndexOf(universe)
                 CanChangeValue = True
                 Universe_SetButtons()
@@ -481,7 +483,7 @@ Partial Public Class Form_Main
     Private Sub Button_Specialists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Specialists.Click
         Form_Specialists.ShowDialog()
     End Sub
-    Private Sub Button_Settings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Settings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Settings.Click
         Form_Settings.ShowDialog()
     End Sub
 

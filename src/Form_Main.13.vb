@@ -6,7 +6,7 @@ Partial Public Class Form_Main
     ''' station, the whole complex, or the complex's stations inside a galaxy, cluster, sector or
     ''' zone. With no complex selected, nothing changes.
     ''' </summary>
-    Private Sub Button_OnFabrics_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_OnFabrics_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_OnFabrics.Click
         If SelectedComplex Is Nothing Then Return
         If TypeOf ComplexTree.SelectedItem Is user_station Then
             Dim _station = CType(ComplexTree.SelectedItem, user_station)
@@ -95,7 +95,7 @@ Partial Public Class Form_Main
         End If
     End Sub
 
-    Sub Check_AllFabrics_Complex_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub Check_AllFabrics_Complex_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_AllFabrics_Complex.CheckedChanged
         ' A checked box means all fabrics count, so the "only producing" flag is its inverse. All
         ' three balance pages get the same value.
         StationBalance.OnlyProducingFabrics = Not Check_AllFabrics_Complex.Checked
@@ -103,14 +103,14 @@ Partial Public Class Form_Main
         SystemBalance.OnlyProducingFabrics = Not Check_AllFabrics_Complex.Checked
     End Sub
 
-    Sub Check_Reputation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub Check_Reputation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_Reputation.CheckedChanged
         ' Station status in the tree is updated before the balance is refreshed with the new
         ' setting.
         ComplexTree.UpdateStationsStatus()
         SystemBalance.CheckReputation = Check_Reputation.Checked
         SystemBalance.Refresh()
     End Sub
-    Sub Check_AllFabrics_Station_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub Check_AllFabrics_Station_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_AllFabrics_Station.CheckedChanged
         StationProduction.OnlyProducingFabrics = Not Check_AllFabrics_Station.Checked
         LevelProduction.OnlyProducingFabrics = Not Check_AllFabrics_Station.Checked
         StationTree.UpdateStatus()
@@ -156,7 +156,7 @@ Partial Public Class Form_Main
         Next
     End Sub
 
-    Private Sub Button_Reputation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Reputation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Reputation.Click
         ' The relation faction is set before the modal dialog opens, so the dialog shows
         ' reputation toward the player.
         Form_Reputation.RelationFactionId = "player"

@@ -67,7 +67,7 @@ Partial Public Class Form_Main
         With Me.StationBuild
             .SetLocalization()
             .Dock = DockStyle.Fill
-            Me.Hide()
+            .Hide()
         End With
         'Prepare dynamic page LevelBuild
         With Me.LevelBuild
@@ -183,7 +183,7 @@ Partial Public Class Form_Main
         ' Each unsaved complex is asked about in list order: Yes saves it, No drops its changes,
         ' Cancel keeps the form open and skips storing the window settings.
         If Not Combo_Complex.Items Is Nothing Then
-            For Each C As user_complex In Combo_Complex.Items
+            For Each C As user_complex In Combo_Complex.Items.Cast(Of user_complex).ToList
                 If C.IsChanged = True Then
                     ' "%%1" in the localized text is replaced by the complex name; the two texts
                     ' are joined by a line break.
@@ -486,12 +486,12 @@ Partial Public Class Form_Main
             ' is ignored.
             Dim Ind As Integer = .Items.IndexOf(Complex)
             If Ind > -1 Then
-                .Items.RemoveAt(Ind)
-                .Items.Insert(Ind, Complex)
                 ' Selection is restored with CanChangeValue off so
                 ' Combo_Complex_SelectedIndexChanged does not call Complex_Set again for the same
-                ' complex.
+                ' complex (Mono raises it on the removal too).
                 CanChangeValue = False
+                .Items.RemoveAt(Ind)
+                .Items.Insert(Ind, Complex)
                 .SelectedIndex = .Items.IndexOf(Complex)
                 CanChangeValue = True
                 Complex_SetButtons()

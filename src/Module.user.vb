@@ -280,8 +280,8 @@ Partial Module user
 
             If dialog.ShowDialog = DialogResult.OK Then
                 FilePath = dialog.FileName
-                ' Keeps the trailing backslash, e.g. C:\saves\a.xml gives C:\saves\.
-                folder = Mid(FilePath, 1, InStrRev(FilePath, "\"))
+                ' Keeps the trailing separator, e.g. C:\saves\a.xml gives C:\saves\.
+                folder = Mid(FilePath, 1, InStrRev(FilePath, IO.Path.DirectorySeparatorChar))
             Else
                 Return OperationStatus.Canceled
             End If

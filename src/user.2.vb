@@ -395,9 +395,9 @@ Return1:
 
         End If
 
-        ' Splits the path at the last backslash. Example: "C:\a\b.xml" gives P = 5, L = 10,
+        ' Splits the path at the last path separator. Example: "C:\a\b.xml" gives P = 5, L = 10,
         ' FileName "b.xml", FilePath2 "C:\a\".
-        Dim P = InStrRev(FilePath, "\")
+        Dim P = InStrRev(FilePath, IO.Path.DirectorySeparatorChar)
         Dim L = Len(FilePath)
         Dim FileName = Right(FilePath, L - P)
         Dim FilePath2 = Left(FilePath, P)
@@ -428,7 +428,7 @@ Return1:
 
         Dim FilePath As String = Complex.FilePath
         ' The path is split before the dialog, from the path the complex had until now.
-        Dim P = InStrRev(FilePath, "\")
+        Dim P = InStrRev(FilePath, IO.Path.DirectorySeparatorChar)
         Dim L = Len(FilePath)
         Dim FileName = Right(FilePath, L - P)
         Dim FilePath2 = Left(FilePath, P)

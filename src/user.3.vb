@@ -116,7 +116,7 @@ Partial Module user
                                         ' a buildcon with that key already exists, Collection.Add
                                         ' throws and the station read returns HasError.
                                         buildcon0 = New xr_universe_buildcon : buildcon0.Key = "buildcon" & CStr(zone1.Buildcons.Count + 1)
-                                        buildcon0.Position = pos : buildcon0.NotDefault = 0 : buildcon0.Zone = zone1 : buildcon0.Station = station
+                                        buildcon0.Position = pos : buildcon0.NotDefault = 1 : buildcon0.Zone = zone1 : buildcon0.Station = station
                                         zone1.Buildcons.Add(buildcon0, buildcon0.Key)
                                     End If
                                     station.Buildcon = buildcon0
@@ -406,7 +406,7 @@ Partial Module user
             path = SaveFileDialog1.FileName
         End If
         Dim size As Integer = Len(path)
-        Dim pos As Integer = InStrRev(path, "\")
+        Dim pos As Integer = InStrRev(path, IO.Path.DirectorySeparatorChar)
         Dim filename As String = Right(path, size - pos)
         Dim pathTemp As String = Left(path, pos)
         ' The backup sits in the same folder, named with a localized prefix in front of the file

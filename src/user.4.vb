@@ -19,9 +19,9 @@ Partial Module user
             ofd.InitialDirectory = lastPath
             If ofd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 universeFile = ofd.FileName
-                ' Keeps the folder with its trailing backslash; for example, "C:\a\b.xml" gives
+                ' Keeps the folder with its trailing separator; for example, "C:\a\b.xml" gives
                 ' "C:\a\". It is only stored after a successful load.
-                lastPath = Mid(universeFile, 1, InStrRev(universeFile, "\"))
+                lastPath = Mid(universeFile, 1, InStrRev(universeFile, IO.Path.DirectorySeparatorChar))
             Else
                 Return OperationStatus.Canceled
             End If

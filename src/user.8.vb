@@ -594,7 +594,7 @@ Partial Module user
             curFile = fi.Name
             Dim newFile As String = curFile.Remove( _
             curFile.Length - fi.Extension.Length)
-            newFile = origFile + "\" + newFile
+            newFile = origFile + IO.Path.DirectorySeparatorChar + newFile
             Using outfile As IO.FileStream = IO.File.Create(newFile)
                 Using Decompress As _
                 IO.Compression.GZipStream = _

@@ -182,7 +182,7 @@ Public ReadOnly Property Balance_New(ByVal Time As Integer, Optional ByVal OnlyP
 
         For Each currStation As user_station In mStations
             If currStation.Used = True Then
-                StationSpecificBalance = currStation.Balance_New(Time, OnlyProducingFabrics, True)
+                StationSpecificBalance = currStation.Balance_New(Time, True, OnlyProducingFabrics)
                 If StationSpecificBalance IsNot Nothing Then
                     For Each currItem As user_balance_item In StationSpecificBalance
                         BalanceFound = False

@@ -16,10 +16,10 @@ Public Class user_station
     Private mExists As Boolean = False
     Private mComplex As user_complex = Nothing
     ''' <summary>
-    ''' Identifies the station inside its complex. It is built from the current time plus
-    ''' milliseconds, so two stations created in the same millisecond get the same key.
+    ''' Identifies the station inside its complex; a new Guid, so stations created in the same
+    ''' millisecond still get different keys.
     ''' </summary>
-    Private mKey As String = DateTime.Now & "." & DateTime.Now.Millisecond
+    Private mKey As String = Guid.NewGuid.ToString
     Private mBuildcon As xr_universe_buildcon = Nothing
     Private mPosition As xr_universe_position
     Private mProductionTime As Integer
