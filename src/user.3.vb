@@ -456,10 +456,10 @@ Partial Module user
 
                 .WriteAttributeString("name", universe.Name)
                 .WriteAttributeString("npcStations", CStr(universe.Galaxy.NPCStationsCount))
-                ' The galaxy section is written only when there are NPC stations. Clusters and
-                ' sectors without NPC stations are left out below, but every zone of a written
-                ' sector is written.
-                If Not universe.Galaxy Is Nothing AndAlso universe.Galaxy.NPCStationsCount <> 0 Then
+                ' The galaxy section is always written: the reader builds the universe from it.
+                ' Clusters and sectors without NPC stations are left out below, but every zone of a
+                ' written sector is written.
+                If Not universe.Galaxy Is Nothing Then
                     '‘акции
                     .WriteStartElement("galaxy")
                     .WriteAttributeString("id", universe.Galaxy.Id)
@@ -500,7 +500,7 @@ Partial Module user
                                     If Not sector.Zones Is Nothing Then
                                         For Each zone As xr_universe_zone In sector.Zones
                                             .WriteStartElement("zone")
-                                            If zone.Id = "tempZone" Then
+                                            If zone.Id = "tempzone" Then
                                                 System.Diagnostics.Debugger.Break()
                                             Else
                                                 .WriteAttributeString("connection", zone.Key)

@@ -215,6 +215,9 @@ Partial Module user
 
                                         Dim npcStation As xr_universe_npc_station = zone.NPC_Station(connection)
                                         Dim owner As String = .GetAttribute("owner")
+                                        Dim nameIndex As String = .GetAttribute("nameindex")
+                                        ' A station made here leaves the reader on its <station> element.
+                                        Dim onStation As Boolean = npcStation Is Nothing
                                         If npcStation Is Nothing Then
                                             Dim position As New xr_universe_position
                                             ' The file writes decimals with "." and these are
@@ -268,11 +271,12 @@ Partial Module user
                                             Dim currentStation As user_station = npcStation.Station
                                             If .IsEmptyElement Then Continue Do
 
-                                            ' When the station was created above, the reader
-                                            ' already moved onto its first child, so this read
-                                            ' steps past that child; for a station that already
-                                            ' existed, ReadStation starts on the first child.
-                                            .Read()
+                                            If Len(nameIndex) <> 0 Then npcStation.NameIndex = CInt(nameIndex)
+
+                                            ' When the station was created above, the reader is
+                                            ' already on its first child; for a station that already
+                                            ' existed, this read moves ReadStation onto the first child.
+                                            If Not onStation Then .Read()
                                             Dim status As OperationStatus = ReadStation(reader, currentStation, True)
                                             If Not status = OperationStatus.Succesful Then
                                                 Return status
@@ -292,6 +296,8 @@ Partial Module user
                                         ' ends with HasError.
                                         Dim npcStation As xr_universe_npc_station = buildcon.NPC_Station
                                         Dim owner As String = .GetAttribute("owner")
+                                        Dim nameIndex As String = .GetAttribute("nameindex")
+                                        Dim onStation As Boolean = npcStation Is Nothing
                                         If npcStation Is Nothing Then
                                             .Read()
 
@@ -326,11 +332,12 @@ Partial Module user
                                         If npcStation Is Nothing Then
                                         Else
                                             If Len(owner) <> 0 Then npcStation.Owner = owner
+                                            If Len(nameIndex) <> 0 Then npcStation.NameIndex = CInt(nameIndex)
 
                                             Dim currentStation As user_station = npcStation.Station
                                             If .IsEmptyElement Then Continue Do
 
-                                            .Read()
+                                            If Not onStation Then .Read()
                                             Dim status As OperationStatus = ReadStation(reader, currentStation, True)
                                             If Not status = OperationStatus.Succesful Then
                                                 Return status
