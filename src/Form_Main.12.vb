@@ -56,7 +56,7 @@ Partial Public Class Form_Main
             ' With UpdatingUniverse set, a new non-standard universe is added and selected before
             ' the complex is registered. Selecting it runs the universe handler.
             If this_complex.ImportSettings.UpdatingUniverse Then
-                Dim this_universe As New user_universe(StandartGalaxy)
+                Dim this_universe As New user_universe(If(this_complex.Galaxy, StandartGalaxy))
                 this_universe.HasChanged = False
                 this_universe.Name = xr.Localize.Text("[4,27]")
                 this_universe.Galaxy.IsStandartGalaxy = False

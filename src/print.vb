@@ -82,7 +82,8 @@ Module print
                 ElseIf PrintSettings.Print_StationSettings.Table Then
                     ' Table mode draws straight onto this event's Graphics rather than into a
                     ' page, so its drawing happens only during the first event. Set_BuildTable
-                    ' must already have run, since it creates page 1 and the table metrics.
+                    ' creates page 1 and the table metrics; printing without a preview needs it here.
+                    Set_BuildTable(e.Graphics, New Font("Arial", 8))
                     Dim Page As print_page = PrintSettings.PageManager(1)
                     Dim px As Single = Page.PrintableArea.X
                     Dim py As Single = Page.PrintableArea.Y

@@ -275,7 +275,7 @@ Partial Module user
                                                                             ' (%%2). This runs before either branch removes or
                                                                             ' unlinks that station. The message box blocks the
                                                                             ' import until the user answers.
-                                                                            If MsgBox(Replace(Replace(xr.Localize.Text("[1001,317]"), "%%1", name), "%%2", buildcon.Station.Name) _
+                                                                            If MsgBox(Replace(Replace(xr.Localize.Text("[1001,317]"), "%%1", name), "%%2", Station.Name) _
                                                                                         & vbLf & xr.Localize.Text("[1001,318]") & vbLf & xr.Localize.Text("[1001,319]"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, Application.ProductName) = MsgBoxResult.Yes Then
                                                                                 ' We delete the station at the location on that buildcon
                                                                                 Form_Main.Complex_RemoveStation(complex, Station)
@@ -410,7 +410,7 @@ Partial Module user
                                                                                                     buildcon.Station = Nothing
                                                                                                     Station.HasChanged = False
                                                                                                 Case user_import_settings.ImportExceptionsHandling.Confirmation
-                                                                                                    If MsgBox(Replace(Replace(xr.Localize.Text("[1001,317]"), "%%1", name), "%%2", buildcon.Station.Name) _
+                                                                                                    If MsgBox(Replace(Replace(xr.Localize.Text("[1001,317]"), "%%1", name), "%%2", Station.Name) _
                                                                                                                 & vbLf & xr.Localize.Text("[1001,318]") & vbLf & xr.Localize.Text("[1001,319]"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, Application.ProductName) = MsgBoxResult.Yes Then
                                                                                                         ' We delete the station at the location on that buildcon
                                                                                                         Form_Main.Complex_RemoveStation(complex, Station)
