@@ -42,7 +42,6 @@ Public Class BalanceGroup
 
         IsCollapsed = False
         textSize = Nothing
-        bFont.Dispose()
     End Sub
 
     Public Property IsCollapsed() As Boolean

@@ -35,7 +35,6 @@ Public Class BalanceItem
         Me.Height = PanelCaption.Height + HSeparator1.Height
 
         Size = Nothing
-        Font.Dispose()
 
         '*** Setup
         LabelCaption.Text = "Ware"

@@ -64,7 +64,6 @@ Public Class CargoGroup
 
         ' Delete vars
         size = Nothing
-        font_bold.Dispose()
 
     End Sub
 

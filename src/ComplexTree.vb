@@ -37,7 +37,6 @@ Public Class ComplexTree
         Me.LabelStatus.Font = LabelFont
 
         MeasureLabelStatus = Nothing
-        LabelFont.Dispose()
     End Sub
 
     Public Property Complex() As user_complex
@@ -207,13 +206,11 @@ Public Class ComplexTree
     Private Sub LabelCaption_MouseEnter(ByVal sender As System.Windows.Forms.Label, ByVal e As System.EventArgs) Handles LabelCaption.MouseEnter
         Dim font As New Font(sender.Font, FontStyle.Bold Or FontStyle.Underline)
         sender.Font = font
-        font.Dispose()
     End Sub
 
     Private Sub LabelCaption_MouseLeave(ByVal sender As System.Windows.Forms.Label, ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
         Dim font As New Font(sender.Font, FontStyle.Bold)
         sender.Font = font
-        font.Dispose()
     End Sub
 
     ''' <summary>

@@ -42,7 +42,6 @@ Public Class ComponentGroup
 
         char_size = Nothing
 
-        bold_font.Dispose()
 
     End Sub
     'Метод New

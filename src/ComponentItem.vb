@@ -34,7 +34,6 @@ Public Class ComponentItem
         Me.Height = PanelCaption.Height + HSeparator1.Height
 
         tsize = Nothing
-        BoldFont.Dispose()
 
         Me.LabelCaption.Text = "Component"
         Me.LabelAmount.Text = "1"

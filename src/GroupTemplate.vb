@@ -34,7 +34,6 @@ Public Class GroupTemplate
         mExpandedHeight = mCollapsedHeight
 
         mMinSize = Nothing
-        mCaptionFont.Dispose()
     End Sub
 
 #Region "Properties"

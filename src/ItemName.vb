@@ -15,7 +15,6 @@ Public Class ItemName
         Height = TextName.Height + Padding.Top
         ItemText = mItemName
 
-        BoldFont.Dispose()
 
     End Sub
 

@@ -14,7 +14,6 @@ Public Class LabelItem
         ' Keeps the control one caption line tall below the top padding; Resize reapplies this so
         ' other heights do not stick.
         Height = LabelCaption.Height + Padding.Top
-        mCaptionFont.Dispose()
     End Sub
 
     Private Sub ItemName_Resize(sender As Object, e As EventArgs) Handles Me.Resize

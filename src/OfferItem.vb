@@ -33,7 +33,6 @@ Public Class OfferItem
         Me.Height = Me.PanelCaption.Height + Me.HSeparator1.Height
 
         size = Nothing
-        boldFont.Dispose()
 
         Me.LabelCaption.Text = "Ware"
         Me.LabelCaption.ForeColor = Color.Sienna

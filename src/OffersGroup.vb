@@ -41,7 +41,6 @@ Public Class OffersGroup
         mCollapsedHeight = PanelCaption.Height + Me.Padding.Top + HSeparator1.Height
         mExpandedHeight = mCollapsedHeight
         dim0 = Nothing
-        group_caption_font.Dispose()
     End Sub
     Public Property IsCollapsed() As Boolean
         Get

@@ -106,7 +106,6 @@ Public Class PriceGroup
         IsCollapsed = False
 
         StndzSize = Nothing
-        mCaptionFont.Dispose()
     End Sub
 
     Private Sub PictureState_Click(sender As Object, e As EventArgs) Handles PictureState.Click

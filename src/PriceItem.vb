@@ -57,7 +57,6 @@ Public Class PriceItem
                     Me.LabelPrice.Font = pFont
                     Me.LabelCaption.Font = pFont
                     Me.LabelCaption.ForeColor = SystemColors.WindowText
-                    pFont.Dispose()
             End Select
         End Set
     End Property

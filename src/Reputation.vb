@@ -36,7 +36,6 @@ Public Class Reputation
 
         '' Release resources
         SizeF = Nothing
-        rFont.Dispose()
 
         '' Set values            
         Me.Label_Faction.Text = "(not defined)"

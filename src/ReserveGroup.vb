@@ -51,7 +51,6 @@ Public Class ReserveGroup
 
         ' ##################################
         s = Nothing
-        bold_font.Dispose()
     End Sub
 
     Public Property IsCollapsed() As Boolean

@@ -245,7 +245,6 @@ Public Class ResourceGroup
         IsCollapsed = True
 
         sSize = Nothing
-        f.Dispose()
     End Sub
 
 #Region "Manejadores de eventos"

@@ -341,14 +341,12 @@ Public Class ResourceItem
   Private Sub LabelCaption_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelCaption.MouseEnter
     Dim TmpFont As New Font(Me.Font, FontStyle.Underline)
     LabelCaption.Font = TmpFont
-    TmpFont.Dispose()
     Me.Focus()
   End Sub
 
   Private Sub LabelCaption_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
     Dim TmpFont As New Font(Me.Font, FontStyle.Regular)
     LabelCaption.Font = TmpFont
-    TmpFont.Dispose()
   End Sub
 
   Private Sub LabelPrice_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelPrice.MouseEnter
@@ -357,7 +355,6 @@ Public Class ResourceItem
     If mStation Is Nothing Then Exit Sub
     Dim TmpFont As New Font(Me.Font, FontStyle.Underline)
     LabelPrice.Font = TmpFont
-    TmpFont.Dispose()
     Me.Focus()
   End Sub
 
@@ -365,7 +362,6 @@ Public Class ResourceItem
     If mStation Is Nothing Then Exit Sub
     Dim TmpFont As New Font(Me.Font, FontStyle.Regular)
     LabelPrice.Font = TmpFont
-    TmpFont.Dispose()
   End Sub
 
   Private Sub LabelPrice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelPrice.Click

@@ -23,7 +23,6 @@ Public Class SecondaryResourcesGroup
         mExpandedHeight = mCollapsedHeight
         Me.IsCollapsed = mIsCollapsed
         lStringSize = Nothing
-        lFont.Dispose()
     End Sub
 
     Public Property IsCollapsed() As Boolean

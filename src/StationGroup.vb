@@ -82,7 +82,6 @@ Public Class StationGroup
         LabelView_MouseLeave(LabelView, New System.EventArgs)
 
         vSize = Nothing
-        vFontDialog.Dispose()
     End Sub
 
 #End Region
@@ -952,7 +951,6 @@ Public Class StationGroup
     Private Sub LabelStation_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelStation.MouseEnter
         Dim vFont As New Font(LabelStation.Font, FontStyle.Bold Or FontStyle.Underline)
         LabelStation.Font = vFont
-        vFont.Dispose()
 
         ' resoud le probleme de clique impossible 
         Focus()
@@ -962,7 +960,6 @@ Public Class StationGroup
     Private Sub LabelStation_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelStation.MouseLeave
         Dim vFont As New Font(LabelStation.Font, FontStyle.Bold)
         LabelStation.Font = vFont
-        vFont.Dispose()
     End Sub
 
 #End Region

@@ -297,7 +297,6 @@ Public Class StationGroup_Economics_Item
 
                 End Select
             End If
-            oFont.Dispose()
         End If
 
     End Sub

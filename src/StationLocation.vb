@@ -18,7 +18,6 @@ Public Class StationLocation
 
         Me.Height = Me.PanelLocation.Height + Me.Padding.Top
 
-        myFont.Dispose()
     End Sub
 
     Private Sub StationLocation_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize

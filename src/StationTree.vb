@@ -34,7 +34,6 @@ Public Class StationTree
         Me.LabelState.Font = mFontBold
         LabelStatus.Hide()
         mLabelSize = Nothing
-        mFontBold.Dispose()
     End Sub
 
     'Producto seleccionado
@@ -345,12 +344,10 @@ Public Class StationTree
     Private Sub LabelCaption_MouseEnter(ByVal sender As Label, ByVal e As System.EventArgs) Handles LabelCaption.MouseEnter
         Dim mNewFont As New Font(sender.Font, FontStyle.Bold Or FontStyle.Underline)
         sender.Font = mNewFont
-        mNewFont.Dispose()
     End Sub
     Private Sub LabelCaption_MouseLeave(ByVal sender As Label, ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
         Dim mNewFont As New Font(sender.Font, FontStyle.Bold)
         sender.Font = mNewFont
-        mNewFont.Dispose()
     End Sub
 
     'Deseleccionar la estación

@@ -157,7 +157,6 @@ Public Class StationTree_Component
                 End Select
 
                 ' Libera memoria
-                aBoldFont.Dispose()
 
                 ' Establece en que estado se encuentra
                 Selected = mSelected
@@ -284,7 +283,6 @@ Public Class StationTree_Component
                         Dim bFont As Font
                         bFont = New Font(Me.Font, FontStyle.Regular)
                         LabelParam2.Font = bFont
-                        bFont.Dispose()
                         LabelParam2.ForeColor = Color.Black
 
                     ' Any state other than Producing shows the stopped icon. States not listed
@@ -296,7 +294,6 @@ Public Class StationTree_Component
                         Dim bFont As Font
                         bFont = New Font(Me.Font, FontStyle.Bold)
                         LabelParam2.Font = bFont
-                        bFont.Dispose()
                         Select Case aFabric.State
                             Case user_fabric.ProductionState.Stopping
                                 LabelParam2.Text = xr.Localize.Text("[5,30]")
@@ -465,7 +462,6 @@ Public Class StationTree_Component
             End If
         End If
         LabelCaption.Font = aFont
-        aFont.Dispose()
         Me.Focus()
     End Sub
 
@@ -478,7 +474,6 @@ Public Class StationTree_Component
             End If
         End If
         LabelCaption.Font = aFont
-        aFont.Dispose()
     End Sub
 
     Private Sub ComboProducts_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboProducts.SelectedIndexChanged

@@ -37,7 +37,6 @@ Public Class StationTree_Sequence
 
         ' clean up
         myDimension = Nothing
-        myFontCaption.Dispose()
 
     End Sub
 
@@ -79,14 +78,12 @@ Public Class StationTree_Sequence
     Private Sub LabelCaption_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles LabelCaption.MouseEnter
         Dim myFontCaption As New Font(Me.LabelCaption.Font, FontStyle.Bold Or FontStyle.Underline)
         Me.LabelCaption.Font = myFontCaption
-        myFontCaption.Dispose()
         Me.Focus()
     End Sub
 
     Private Sub LabelCaption_MouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles LabelCaption.MouseLeave
         Dim myFontCaption As New Font(Me.LabelCaption.Font, FontStyle.Bold)
         Me.LabelCaption.Font = myFontCaption
-        myFontCaption.Dispose()
     End Sub
 
     Public Event Click(ByVal sender As Object)

@@ -47,7 +47,6 @@ Public Class StationTree_Specialist
 
         ' clean up
         myDimension = Nothing
-        myFontCaption.Dispose()
     End Sub
 
 

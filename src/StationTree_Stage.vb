@@ -41,7 +41,6 @@ Public Class StationTree_Stage
 
     'dispose
     size = Nothing
-    font.Dispose()
   End Sub
 
   Public Property IsCollapsed() As Boolean
@@ -305,7 +304,6 @@ Public Class StationTree_Stage
                                       ByVal e As System.EventArgs) Handles LabelCaption.MouseEnter
     Dim font As New Font(Me.LabelCaption.Font, FontStyle.Bold Or FontStyle.Underline)
     Me.LabelCaption.Font = font
-    font.Dispose()
 
     Me.Focus()
   End Sub
@@ -314,7 +312,6 @@ Public Class StationTree_Stage
                                       ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
     Dim font As New Font(Me.LabelCaption.Font, FontStyle.Bold)
     Me.LabelCaption.Font = font
-    font.Dispose()
   End Sub
 
   Private Sub LabelCaption_Click(ByVal sender As Object,

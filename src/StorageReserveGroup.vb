@@ -59,7 +59,6 @@ Public Class StorageReserveGroup
 
         ' Отпускаем
         stringSize = Nothing
-        fBold.Dispose()
 
     End Sub
 
@@ -141,7 +140,6 @@ Public Class StorageReserveGroup
                 Me.LabelReserve.Font = fBold
 
                 ' Отпускаем
-                fBold.Dispose()
 
                 ' Выставляем содержимое
                 FillWareReserve()

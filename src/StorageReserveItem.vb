@@ -34,7 +34,6 @@ Public Class StorageReserveItem
                 LabelReserve.ForeColor = StorageColor
                 LabelReserve.Font = FontStyleBold
 
-                FontStyleBold.Dispose()
             End If
         End Set
     End Property

@@ -40,7 +40,6 @@ Public Class StorageWaresGroup
 
         textSize = Nothing
 
-        doubleSizedFont.Dispose()
     End Sub
 
     Public Property IsCollapsed() As Boolean

@@ -66,7 +66,6 @@ Public Class StoragesGroup
         Me.mExpandedHeight = Me.mCollapsedHeight
         Me.IsCollapsed = False
         mesaureStringSize = Nothing
-        captionFont.Dispose()
 
     End Sub
     Public Overrides Sub Refresh()

@@ -91,6 +91,5 @@ Public Class StoragesReserveItem
         ' The reserve uses the regular font and grey, unlike the bold caption and amount.
         LabelReserve.ForeColor = SystemColors.GrayText
         LabelReserve.Font = Me.Font
-        fontStyleBold.Dispose()
     End Sub
 End Class

@@ -21,7 +21,6 @@ Public Class SystemBalance
         ' A combo 21 high gives a panel of 23; adding the separator (3) and top padding (3) gives
         ' 29.
         Me.Height = Me.PanelCaption.Height + Me.HSeparator1.Height + Me.Padding.Top + Me.Padding.Bottom
-        lNewFont.Dispose()
     End Sub
 
     Public Property Selected() As Boolean
@@ -115,13 +114,11 @@ Public Class SystemBalance
         Dim lNewFont As New Font(sender.Font, FontStyle.Bold Or FontStyle.Underline)
 
         sender.Font = lNewFont
-        lNewFont.Dispose()
     End Sub
     Private Sub LabelCaption_MouseLeave(ByVal sender As System.Windows.Forms.Label, ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
         Dim lNewFont As New Font(sender.Font, FontStyle.Bold)
 
         sender.Font = lNewFont
-        lNewFont.Dispose()
     End Sub
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Height is reset on every resize, so only the width follows the parent.

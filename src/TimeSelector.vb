@@ -31,7 +31,6 @@ Public Class TimeSelector
         End If
         Button_Time.Width = Button_Time.Height
         Panel_Time.Width = Button_Time.Width + 5
-        TitleFont.Dispose()
 
         FillTimeSelector()
     End Sub

@@ -331,7 +331,6 @@ Public Class TradesGroup
         TextSize = Nothing
 
         'Dispose the resources
-        CaptionFont.Dispose()
     End Sub
 
     'Control resize event

@@ -32,7 +32,6 @@ Public Class WareListItem
         ' height.
         Me.Height = PanelCaption.Height + HSeparator1.Height
 
-        fntBigText.Dispose()
         sz = Nothing
     End Sub
 
@@ -111,7 +110,6 @@ Public Class WareListItem
     Private Sub LabelCaption_MouseEnter(sender As Object, e As EventArgs) Handles LabelCaption.MouseEnter
         Dim fntNewFont As New System.Drawing.Font(LabelCaption.Font, FontStyle.Bold Or FontStyle.Underline)
         LabelCaption.Font = fntNewFont
-        fntNewFont.Dispose()
 
         Me.Focus()
     End Sub
@@ -119,6 +117,5 @@ Public Class WareListItem
     Private Sub LabelCaption_MouseLeave(sender As Object, e As EventArgs) Handles LabelCaption.MouseLeave
         Dim fntNewFont As New System.Drawing.Font(LabelCaption.Font, FontStyle.Bold)
         LabelCaption.Font = fntNewFont
-        fntNewFont.Dispose()
     End Sub
 End Class

@@ -23,7 +23,6 @@ Public Class WareMethodCaption
 
         'Cleanup
         LSize = Nothing
-        LBoldFont.Dispose()
 
     End Sub
 

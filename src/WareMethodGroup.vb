@@ -61,7 +61,6 @@ Public Class WareMethodGroup
         ' This sets the initial image and height through the property.
         Me.IsCollapsed = True
         textSize = Nothing
-        fontBold.Dispose()
     End Sub
     
     ''' <summary>
@@ -396,7 +395,6 @@ Public Class WareMethodGroup
             Next
         End If
 
-        fontBold.Dispose()
         
         ' Reset scroll state
         Me.IsCollapsed = wasCollapsed

@@ -39,7 +39,6 @@ Public Class WareMethodItem
 
         sf = Nothing
 
-        FontBold.Dispose()
     End Sub
 
     Public Property Ware() As xr_ware_resource
@@ -80,7 +79,6 @@ Public Class WareMethodItem
         Dim Fuu As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Underline)
 
         Me.LabelCaption.Font = Fuu
-        Fuu.Dispose()
         Me.Focus()
     End Sub
 
@@ -88,7 +86,6 @@ Public Class WareMethodItem
         Dim Fr As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Regular)
 
         Me.LabelCaption.Font = Fr
-        Fr.Dispose()
     End Sub
 #End Region
 

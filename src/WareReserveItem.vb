@@ -54,7 +54,6 @@ Public Class WareReserveItem
                     Else
                         LabelAmount.Image = My.Resources.reserve_over_resource
                     End If
-                    tFont.Dispose()
                 Else
                     LabelAmount.Font = Me.Font
                     LabelAmount.Image = Nothing

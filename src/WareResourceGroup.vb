@@ -39,7 +39,6 @@ Public Class WareResourceGroup
         Me.IsCollapsed = True
 
         size_eighteen = Nothing
-        h_font.Dispose()
 
     End Sub
 
@@ -180,7 +179,6 @@ Public Class WareResourceGroup
         ' This uses the caption's family and size with underline as the only style.
         Dim h_font As New Font(Me.LabelCaption.Font, FontStyle.Underline)
         sender.Font = h_font
-        h_font.Dispose()
         sender.Focus()
 
     End Sub
@@ -188,6 +186,5 @@ Public Class WareResourceGroup
     Private Sub wareControl_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim h_font As New Font(Me.LabelCaption.Font, FontStyle.Regular)
         sender.Font = h_font
-        h_font.Dispose()
     End Sub
 End Class

@@ -22,7 +22,6 @@ Public Class WareSpec
 
         'Cleanup
         LSize = Nothing
-        LBoldFont.Dispose()
 
     End Sub
 

@@ -39,7 +39,6 @@ Public Class WareStationGroup
         IsCollapsed = True
 
         tSize = Nothing
-        tFont.Dispose()
     End Sub
 
     ' Reading IsCollapsed
