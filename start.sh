@@ -6,7 +6,6 @@ cd "$(dirname "$0")"
 csharp -r:Microsoft.VisualBasic.dll -e "Microsoft.VisualBasic.Interaction.SaveSetting(\"XRB\", \"Folders\", \"GamePath\", \"$PWD/stubs/game\");"
 export MONO_IOMAP=all LC_ALL=ru_RU.UTF-8
 if [ -z "$DISPLAY" ]; then
-    Xvfb :99 -screen 0 1280x1024x24 & export DISPLAY=:99
-    sleep 1
+    exec xvfb-run -a -s "-screen 0 1280x1024x24" mono src/bin/Debug/net48/XRB.exe "$@"
 fi
 exec mono src/bin/Debug/net48/XRB.exe "$@"
