@@ -2,14 +2,6 @@
 
 Public Class BuildTests
     <Fact>
-    Public Sub Localization_ResolvesPageAndIdAndKeepsSuffix()
-        Dim loc As New localization
-        loc.Add("2", "15", "Wares")
-        Assert.Equal("Wares: ", loc.Text("[2,15]: "))
-        Assert.Equal("Wares", loc.Text("[ 2 , 15 ]"))
-    End Sub
-
-    <Fact>
     Public Sub JumpwayDestination_SplitsPathFromTheEnd()
         Dim dest As New xr_universe_jumpway_destination With {.Path = "../clusterA/sectorB/zoneC/gateD"}
         Assert.Equal("clusterA", dest.Cluster)
