@@ -409,7 +409,7 @@ Partial Public Class Form_Main
 
                 Else
                     'Entry X liegt NICHT im Cluster
-                    Dim Zone As xr_universe_zone = Sector(ConUni_Highway.EntryPoint.Key)
+                    Dim Zone As xr_universe_zone = Sector(ConUni_Highway.EntryPoint.Zone)
 
                     ' For a highway that enters from outside, the inner points are placed relative
                     ' to the entry zone, so drawn X = (P.X - EntryPoint.AbsPosition.X) +

@@ -346,7 +346,8 @@ Return1:
                 .Connection = NPCStation.Connection,
                 .Description = NPCStation.Description,
                 .Id = NPCStation.Id,
-                .Name = NPCStation.Name,
+                .Name = NPCStation.ClearName,
+                .NameIndex = NPCStation.NameIndex,
                 .Owner = NPCStation.Owner,
                 .Position = New xr_universe_position With
                 {

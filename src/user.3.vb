@@ -454,7 +454,7 @@ Partial Module user
                 .WriteComment("X Rebirth build 2.0 Universe Save File")
                 .WriteStartElement("universe")
 
-                .WriteAttributeString("name", universe.Name)
+                .WriteAttributeString("name", universe.ClearName)
                 .WriteAttributeString("npcStations", CStr(universe.Galaxy.NPCStationsCount))
                 ' The galaxy section is always written: the reader builds the universe from it.
                 ' Clusters and sectors without NPC stations are left out below, but every zone of a
@@ -500,11 +500,9 @@ Partial Module user
                                     If Not sector.Zones Is Nothing Then
                                         For Each zone As xr_universe_zone In sector.Zones
                                             .WriteStartElement("zone")
-                                            If zone.Id = "tempzone" Then
-                                                System.Diagnostics.Debugger.Break()
-                                            Else
-                                                .WriteAttributeString("connection", zone.Key)
-                                            End If
+                                            ' A temp zone is written by its key too; the reader finds it only
+                                            ' when the galaxy it copies holds that zone.
+                                            .WriteAttributeString("connection", zone.Key)
                                             If Not zone.GetOwnerValue() Is Nothing Then .WriteAttributeString("owner", zone.GetOwnerValue())
                                             'Write stations
                                             If Not zone.NPC_Stations Is Nothing Then
@@ -531,7 +529,7 @@ Partial Module user
                                                     ' open, and the document is never ended.
                                                     Application.DoEvents()
                                                     If CancelOperation Then Return OperationStatus.Canceled
-                                                    Dim sWrite As OperationStatus = WriteStation(writer, objStation.Station, True, True)
+                                                    Dim sWrite As OperationStatus = WriteStation(writer, objStation.Station, True)
                                                     ' The first station that fails or is cancelled stops
                                                     ' the whole write. That status is passed up
                                                     ' unchanged.
@@ -553,7 +551,7 @@ Partial Module user
                                                     'Write station
                                                     Application.DoEvents()
                                                     If CancelOperation Then Return OperationStatus.Canceled
-                                                    Dim sWrite As OperationStatus = WriteStation(writer, objBuildcon.NPC_Station.Station, True, True)
+                                                    Dim sWrite As OperationStatus = WriteStation(writer, objBuildcon.NPC_Station.Station, True)
                                                     If sWrite <> OperationStatus.Succesful Then Return sWrite
                                                     .WriteEndElement()
                                                 Next objBuildcon
