@@ -196,6 +196,7 @@ Public Class Reputation
 
         Me.Label_Relation.Text = CStr(Me.mFaction.Relation(Me.mRelationFactionId))
         Me.mRelationValue = Me.mFaction.Relation(Me.mRelationFactionId)
+        Form_Main.SelectedUniverse.HasChanged = True
         Me.Panel_Reputation_Paint(Nothing, Nothing)
     End Sub
 

@@ -15,7 +15,7 @@ Public Module Program
 
     Public Sub Start()
         If Started Then Return
-        SaveSetting(Application.ProductName, "Folders", "GamePath", IO.Path.Combine(Root, "stubs", "game"))
+        SaveSetting("XRB", "Folders", "GamePath", IO.Path.Combine(Root, "stubs", "game"))
         Main.Show()
         Application.DoEvents()
         Started = True
