@@ -62,7 +62,7 @@ Public Class xr_universe_highway_point
     Private mZone As String
     Public Property Zone As String
         Get
-            ' An empty or unset Zone falls back to the zone segment of the path.
+            ' An empty or unset Zone falls back to the last path segment.
             If Len(mZone) = 0 Then
                 Return GetZoneByPath()
             Else
@@ -76,13 +76,12 @@ Public Class xr_universe_highway_point
     End Property
 
     ''' <summary>
-    ''' The segment before Key: "../../zone/gate" gives "zone". Empty string while Path is unset.
+    ''' The same segment as Key. Empty string while Path is unset.
     ''' </summary>
     Public Function GetZoneByPath() As String
         Dim z As String = ""
         If Len(mPath) Then
-            Dim parts() As String = Split(mPath, "/")
-            z = parts(Math.Max(UBound(parts) - 1, 0))
+            z = Strings.Mid(mPath, InStrRev(mPath, "/") + 1, Len(mPath))
         End If
         Return z
     End Function
