@@ -15,7 +15,7 @@ Public Class StartTests
     Public Sub GameData_ReadersLoadEveryPart()
         Dim builder As xr_builder = xr.Builders("units_size_xl_builder_ship_alpha_macro")
         Assert.Equal(2, builder.Buildmodule.Stations.Count)
-        Assert.Equal(4, xr.StandartGalaxy.Factions.Count)
+        Assert.Equal(5, xr.StandartGalaxy.Factions.Count)
         Dim cluster As xr_universe_cluster = xr.StandartGalaxy.Clusters("Cluster01_connection")
         Assert.Equal(2, cluster.Sectors.Count)
         Assert.Equal(3, cluster("Sector01_connection").Zones.Count)

@@ -13,6 +13,7 @@ Public Class UniverseTests
         Main.TabComplex.SelectedTab = Main.Page_Universe
         Application.DoEvents()
         Failure = Nothing
+        Main.Combo_Universe.SelectedIndex = 0
         Main.Button_UniverseNew.PerformClick()
         ' The map starts on the galaxy: Back is enabled on every level below it.
         While Main.Button_Map_Back.Enabled
