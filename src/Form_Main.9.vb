@@ -152,7 +152,7 @@ Partial Public Class Form_Main
 
         Else
           '------------Relative Koordinaten
-          Dim Zone As xr_universe_zone = Sector(Highway.EntryPoint.Key)
+          Dim Zone As xr_universe_zone = Sector(Highway.EntryPoint.Zone)
 
           ' The offset moves the spline points, which are relative to the entry point, into the
           ' sector-centred frame used by the zones.
