@@ -2849,6 +2849,19 @@ Public Class user_station
         End If
     End Sub
 
+    ''' <summary>
+    ''' A copy of the given trade wares: TradeWares drops wares and sets limits on it, so the bundled
+    ''' trade data and the station's Trades stay as they were between calls.
+    ''' </summary>
+    Private Shared Function CopyTradeWares(ByVal source As Collection) As Collection
+        If source Is Nothing Then Return Nothing
+        Dim copy As New Collection
+        For Each ware As xr_tradestation_ware In source
+            copy.Add(New xr_tradestation_ware With {.WareId = ware.WareId, .AllowBuy = ware.AllowBuy, .AllowSell = ware.AllowSell, .Limit = ware.Limit}, ware.WareId)
+        Next
+        Return copy
+    End Function
+
     Public Function TradeWares() As Collection
         Dim tmpTradeWares As Collection = Nothing
 
@@ -2857,7 +2870,7 @@ Public Class user_station
                 Dim stationId As String = mId
                 ' With a StationType, wares are looked up by type and no station id is passed.
                 If StationType IsNot Nothing Then stationId = Nothing
-                tmpTradeWares = xr.TradeStations.GetTradestationWares(stationId, StationType)
+                tmpTradeWares = CopyTradeWares(xr.TradeStations.GetTradestationWares(stationId, StationType))
                 If Not tmpTradeWares Is Nothing Then
                     Dim tmpWares As Collection = Nothing
                     For tmpLoop = 1 To 2
@@ -2883,7 +2896,7 @@ Public Class user_station
                 End If
             End If
         Else
-            tmpTradeWares = Trades
+            tmpTradeWares = CopyTradeWares(Trades)
         End If
 
         ' set limits
