@@ -42,7 +42,6 @@ Public Class Form_Balance
         Clipboard.SetImage(memoryImage)
 
         mg.Dispose()
-        memoryImage.Dispose()
 
         ' Marks the key as consumed so child controls do not also process it.
         e.Handled = True

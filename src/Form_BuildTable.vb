@@ -23,7 +23,6 @@ Public Class Form_BuildTable
                                       0, 0, clentSize)
             Clipboard.SetImage(SaveImage)
             SaveGraph.Dispose()
-            SaveImage.Dispose()
             e.Handled = True
         End If
     End Sub

@@ -271,7 +271,6 @@ Partial Public Class Form_Main
                 memoryGraphics.CopyFromScreen(CopyControl.RectangleToScreen(CopyControl.ClientRectangle).X, CopyControl.RectangleToScreen(CopyControl.ClientRectangle).Y, 0, 0, CopyControl.ClientSize)
                 Clipboard.SetImage(memoryImage)
                 memoryGraphics.Dispose()
-                memoryImage.Dispose()
                 e.Handled = True
             End If
         End If

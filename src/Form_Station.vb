@@ -52,7 +52,6 @@ Public Class Form_Station
                 Clipboard.SetImage(memoryImage)
 
                 g.Dispose()
-                memoryImage.Dispose()
 
                 e.Handled = True
             End If
