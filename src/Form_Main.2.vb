@@ -383,7 +383,6 @@ Partial Public Class Form_Main
 
         With WarePage
             .Ware = ware
-            AddHandler .WareSelected, AddressOf WareSelected
             .Show()
         End With
 
@@ -392,7 +391,7 @@ Partial Public Class Form_Main
         Panel_UniverseWare_Paint(Nothing, Nothing)
 
     End Sub
-    Private Sub WareSelected(ByVal ware As xr_ware)
+    Private Sub WareSelected(ByVal ware As xr_ware) Handles WarePage.WareSelected
         WaresList.SelectedItem = ware
         TabMain.SelectedIndex = 2
     End Sub
