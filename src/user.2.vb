@@ -348,6 +348,7 @@ Return1:
                 .Id = NPCStation.Id,
                 .Name = NPCStation.Name,
                 .Owner = NPCStation.Owner,
+                .NameIndex = NPCStation.NameIndex,
                 .Position = New xr_universe_position With
                 {
                   .X = NPCStation.Position.X,
