@@ -349,7 +349,6 @@ Return1:
                 .Name = NPCStation.ClearName,
                 .NameIndex = NPCStation.NameIndex,
                 .Owner = NPCStation.Owner,
-                .NameIndex = NPCStation.NameIndex,
                 .Position = New xr_universe_position With
                 {
                   .X = NPCStation.Position.X,
