@@ -50,10 +50,15 @@ Public Class WaresTests
             If Main.Button_MapWare_Back.Enabled Then Main.Button_MapWare_Back.PerformClick()
         Next
         Dim objects As FieldInfo = GetType(Form_Main).GetField("WareMap_Objects", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim mapScale As FieldInfo = GetType(Form_Main).GetField("Map_UserScale", BindingFlags.NonPublic Or BindingFlags.Instance)
+        mapScale.SetValue(Main, 3.0F)
         For Each key In {"Cluster01_connection", "Sector01_connection"}
             Dim target As map_object = CType(objects.GetValue(Main), Collection).Cast(Of map_object)().First(Function(o) o.Tag.Key = key)
             Click(Main.Panel_UniverseWare, New Point(target.CursorRect.X + 3, target.CursorRect.Y + 3))
         Next
+        ' The drill-down resets the ware map's view, not the universe map's.
+        Assert.Equal(3.0F, mapScale.GetValue(Main))
+        mapScale.SetValue(Main, 1.7F)
         Dim sector As xr_universe_sector = Main.SelectedUniverse.Galaxy.Clusters("Cluster01_connection")("Sector01_connection")
         Assert.Equal(xr.Get_Lang(sector.Cluster.Name), Main.Button_MapWare_Back.Text)
         Assert.NotEmpty(CType(objects.GetValue(Main), Collection).Cast(Of map_object)().Single(Function(o) o.Tag.Key = "Zone01_connection").Name)
