@@ -24,7 +24,7 @@ Public Class ComplexTree
 
         Me.Font = SystemFonts.DialogFont
         Dim LabelFont As New Font(Me.Font, FontStyle.Bold)
-        Dim G As Graphics = Me.CreateGraphics
+        Dim G As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         Dim MeasureLabelStatus As SizeF = G.MeasureString(LabelStatusText, Me.Font)
         G.Dispose()
 
