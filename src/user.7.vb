@@ -589,7 +589,7 @@ naechste_buildcon:
         If UserStations = True AndAlso Not Form_Main.SelectedComplex Is Nothing Then
             ' Player stations come only from the selected complex, looked up by the zone's key. No
             ' reputation check applies to them.
-            Dim zonestations As Collection = Form_Main.SelectedComplex.Stations.Item(Zone.Key)
+            Dim zonestations As Collection = Form_Main.SelectedComplex.StationsByZone(Zone.Key)
             If Not zonestations Is Nothing Then
                 For Each cStation As user_station In zonestations
                     ' Only stations marked both Used and Exists are counted.
