@@ -18,7 +18,7 @@ Public Class BalanceGroup
         Me.Font = SystemFonts.DialogFont
         Dim bFont As New Font(Me.Font, FontStyle.Bold)
 
-        Dim g As Graphics = Me.CreateGraphics
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         ' Eighteen zeros set the width of the balance column. Credit and debit get that width
         ' divided by 1.4, for example 126 becomes 90.
         Dim s As String = New String("0", 18)

@@ -18,7 +18,7 @@ Public Class PriceItem
 
         ' Eighteen zeros set the price label width and the caption height plus 4 pixels, wide
         ' enough for an 18-digit amount.
-        Dim g As Graphics = Me.CreateGraphics()
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         Dim daStr As String = New String("0", 18)
         Dim SizeF As SizeF = g.MeasureString(daStr, Me.Font)
         g.Dispose()

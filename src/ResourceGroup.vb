@@ -222,7 +222,7 @@ Public Class ResourceGroup
 
         'En esta variable acumularemos la cantidad de píxeles de ancho que tendrá el combo de precios
         'y las etiquetas de volumen y peso
-        Dim g As Graphics = CreateGraphics()
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         ' Widths are sized from eighteen zeros in the dialog font. If they measure 126 pixels, the
         ' combo gets 126 and each label 90.
         Dim s As String = New String("0"c, 18)
