@@ -91,7 +91,9 @@ Partial Public Class Form_Main
         With Combo_Complex
             ' SelectedComplex must be in the combo. An index of -1 would make RemoveAt throw.
             Dim this_index As Integer = .Items.IndexOf(SelectedComplex)
+            CanChangeValue = False
             .Items.RemoveAt(this_index)
+            CanChangeValue = True
             ' Clearing the WithEvents field detaches its handlers, so the closed complex raises
             ' nothing to this form.
             SelectedComplex = Nothing
