@@ -356,7 +356,8 @@ Public Class Form_Building
         End If
 
         Dim newUpgradeFlags As New Collection
-        For Each item As user_resource In upgrades
+        ' Upgrades is Nothing for a station whose components carry none.
+        For Each item As user_resource In If(upgrades, New Collection)
             Dim bIsUsed As Boolean = True
             If Not IsNothing(user.UpgradesFlags) Then
                 Try
