@@ -2969,6 +2969,7 @@ Public Class user_station
                     If Price > ware.Price.Max Then Price = ware.Price.Max
                     tmpPrice.Buy = Price
                 Else
+                    tmpPrice.Buy = 0
                     If tmpPrice.Sell = 0 Then
                         Prices.Remove(tmpPrice.WareId)
                         If Prices.Count = 0 Then Prices = Nothing
@@ -3039,6 +3040,7 @@ Public Class user_station
                     If Price > ware.Price.Max Then Price = ware.Price.Max
                     tmpPrice.Sell = Price
                 Else
+                    tmpPrice.Sell = 0
                     If tmpPrice.Buy = 0 Then
                         Prices.Remove(tmpPrice.WareId)
                         If Prices.Count = 0 Then Prices = Nothing
