@@ -1,0 +1,186 @@
+''' <summary>
+''' Stations and complexes as a user makes them in the main window: build, balance, save, close,
+''' load, and the price and ships loading dialogs of their pages.
+''' </summary>
+Public Class ComplexTests
+    Private Const Alpha As String = "units_size_xl_builder_ship_alpha_macro"
+    Private Const Beta As String = "units_size_xl_builder_ship_beta_macro"
+
+    Public Sub New()
+        Program.Start()
+        Main.TabMain.SelectedIndex = 0
+        Main.Button_NewComplex.PerformClick()
+    End Sub
+
+    ''' <summary>Picks builder and station on the station page, sets the stages and accepts.</summary>
+    Private Function Build(builderId As String, stationId As String, allStages As Boolean) As user_station
+        Main.TabMain.SelectedIndex = 1
+        Main.ComboBox_Builders.SelectedItem = xr.Builders(builderId).Name
+        Main.ComboBox_Station.SelectedIndex = -1
+        Main.ComboBox_Station.SelectedItem = xr.Get_Lang(user.Station_GetById(stationId).Name)
+        If allStages Then Main.Button_StagesAll.PerformClick() Else Main.Button_StageA1.PerformClick()
+        Dim key As String = Main.SelectedStation.Key
+        Main.Button_Accept.PerformClick()
+        Main.TabMain.SelectedIndex = 0
+        Return Main.SelectedComplex.Station(key)
+    End Function
+
+    ''' <summary>Runs the dialog's buttons once the modal dialog is up.</summary>
+    Private Sub WhenShown(action As Action)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   action()
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub Station_BuiltFromBuilderAndStages_GivesItsProductionBalance()
+        Main.TabMain.SelectedIndex = 1
+        Main.ComboBox_Builders.SelectedItem = xr.Builders(Alpha).Name
+        Main.ComboBox_Station.SelectedIndex = -1
+        Main.ComboBox_Station.SelectedItem = xr.Get_Lang(user.Station_GetById("station_metals_macro").Name)
+        Main.Button_StageA1.PerformClick()
+        Assert.Equal(2160.0, Main.SelectedStation.Balance_New(3600)("refinedmetals").Debit)
+
+        Dim smeltery = Build(Alpha, "station_metals_macro", True)
+        Assert.Same(Main.SelectedComplex, smeltery.Complex)
+        Dim balance = Main.SelectedComplex.Balance_New(3600)
+        Assert.Equal(3760.0, balance("refinedmetals").Debit)
+        Assert.Equal(1400.0, balance("siliconwafers").Debit)
+        Assert.Equal(-6360.0, balance("energycells").Credit)
+        Assert.Equal(-4480.0, balance("ore").Credit)
+        Assert.Equal(-2400.0, balance("silicon").Credit)
+    End Sub
+
+    <Fact>
+    Public Sub ComplexTreeAndBalancePage_ShowInTheirPanels()
+        ' Mono parents a control's window only if it is made after its parent's.
+        Dim parentOf = Function(c As Control) CType(GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("GetParent",
+            Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {c.Handle, False}), IntPtr)
+        Build(Alpha, "station_metals_macro", True)
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        For Each c As Control In {Main.ComplexTree, Main.ComplexBalance.Economies, Main.ComplexBalance.Products, Main.ComplexBalance.TotalPrice}
+            Assert.Equal(c.Parent.Handle, parentOf(c))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Station_CopyPasteAndCut_KeepTheComplexAndTheWareMap()
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Main.ComplexTree.SelectedItem = plant
+        Main.Button_Copy.PerformClick()
+        Main.Button_Paste.PerformClick()
+        Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+        Main.ComplexTree.SelectedItem = plant
+        Main.Button_Cut.PerformClick()
+        Assert.Equal(1, Main.SelectedComplex.Stations.Count)
+        Assert.Null(Main.SelectedComplex.Station(plant.Key))
+        Main.Button_Paste.PerformClick()
+        Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Complex_SavedClosedAndLoaded_KeepsStationsStagesBuildSpotPricesAndOffers()
+        Dim smeltery = Build(Alpha, "station_metals_macro", True)
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Build(Beta, "station_food_macro", False)
+        Dim zone As xr_universe_zone = xr.StandartGalaxy.Clusters.Item(1).Sectors.Item(1).Zones.Item(1)
+        Dim spot As New xr_universe_buildcon With {.Key = "buildcon" & zone.Buildcons.Count + 1, .NotDefault = 1, .Zone = zone,
+            .Position = New xr_universe_position With {.X = 1250.5, .Y = -300, .Z = 42000}}
+        zone.Buildcons.Add(spot, spot.Key)
+        plant.Buildcon = spot
+        smeltery.Price_Sell("refinedmetals") = 200
+        smeltery.Price_Buy("ore") = 55
+        smeltery.Offers.Add("refinedmetals", 190.5, 300, 0, "")
+        smeltery.Offers.Add("ore", 52.25, 10, 500, "")
+        Dim complex = Main.SelectedComplex
+        complex.FilePath = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString & ".xml")
+        complex.IsChanged = True
+        Main.Button_SaveComplex.PerformClick()
+        complex.IsChanged = True
+        Main.Button_SaveComplex.PerformClick()
+        Assert.False(complex.IsChanged)
+        Dim backup = IO.Path.Combine(IO.Path.GetTempPath(), xr.Localize.Text("[1001,10]") & IO.Path.GetFileName(complex.FilePath))
+        Assert.True(IO.File.Exists(backup))
+        Dim count As Integer = Main.Combo_Complex.Items.Count
+        Main.Button_CloseComplex.PerformClick()
+        Assert.Equal(count - 1, Main.Combo_Complex.Items.Count)
+        zone.Buildcons.Remove(spot.Key)
+
+        Dim loaded As New user_complex With {.FilePath = complex.FilePath}
+        Assert.Equal(user.OperationStatus.Succesful, user.Complex_Load(loaded))
+        Dim ids = loaded.Stations.Cast(Of user_station).Select(Function(s) s.Id).ToList
+        Assert.Equal({"station_metals_macro", "station_energy_macro", "station_food_macro"}, ids)
+        Dim smeltery2 As user_station = loaded.Stations(1), plant2 As user_station = loaded.Stations(2)
+        Assert.True(smeltery2("B")(2).Used)
+        Assert.False(plant2("A")(2).Used)
+        Assert.Equal(42000.0, plant2.Buildcon.Position.Z)
+        Assert.Equal(1250.5, plant2.Buildcon.Position.X)
+        Assert.Same(zone, plant2.Buildcon.Zone)
+        Assert.Equal(1, plant2.Buildcon.NotDefault)
+        Assert.Equal(200L, smeltery2.Price_Sell("refinedmetals"))
+        Assert.Equal(55L, smeltery2.Price_Buy("ore"))
+        Assert.Equal(190.5F, smeltery2.Offers.Sell()("refinedmetals").Price)
+        Assert.Equal(500L, smeltery2.Offers.Buy()("ore").Desired)
+        Dim before = complex.Balance_New(3600), after = loaded.Balance_New(3600)
+        Assert.Equal(before.Count, after.Count)
+        For Each item As user_balance_item In before
+            Assert.Equal(item.Debit + item.Credit, after(item.Ware.Id).Debit + after(item.Ware.Id).Credit)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ComplexBalance_WithAllFabrics_CountsAStoppedFabric()
+        Dim smeltery = Build(Alpha, "station_metals_macro", True)
+        Main.ComplexTree.SelectedItem = smeltery
+        Main.Button_Station_Property.PerformClick()
+        Main.SelectedStation("B")(2).Fabrics(1).State = user_fabric.ProductionState.Stopping
+        Main.SelectedStation.HasChanged = True
+        Main.Button_Accept.PerformClick()
+        Main.TabMain.SelectedIndex = 0
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+
+        Main.Check_AllFabrics_Complex.Checked = False
+        Assert.False(Main.ComplexBalance.Economies.Balance.Contains("siliconwafers"))
+        Assert.False(Main.SelectedComplex.Balance_New(3600, True).Contains("siliconwafers"))
+        Main.Check_AllFabrics_Complex.Checked = True
+        Assert.Equal(1400.0, Main.ComplexBalance.Economies.Balance("siliconwafers").Debit)
+        Assert.Equal(1400.0, Main.SelectedComplex.Balance_New(3600, False)("siliconwafers").Debit)
+        Main.Check_AllFabrics_Complex.Checked = False
+    End Sub
+
+    <Fact>
+    Public Sub WarePrice_SetAndResetFromTheStationPage_LeavesTheOtherPrice()
+        Dim smeltery = Build(Alpha, "station_metals_macro", True)
+        smeltery.Price_Sell("ore") = 58
+        Main.ComplexTree.SelectedItem = smeltery
+        Dim row = Main.StationBalance.Controls.Find("resource_ore", True)(0)
+        Dim click = Sub() row.GetType().GetMethod("LabelPrice_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(row, {row, EventArgs.Empty})
+        Dim dialog = XRB.My.MyProject.Forms.Form_WarePrice
+        WhenShown(Sub()
+                      dialog.TrackBar_Price.Value = 57
+                      dialog.Button_Apply.PerformClick()
+                  End Sub)
+        click()
+        Assert.Equal(57L, smeltery.Price_Buy("ore"))
+        WhenShown(Sub()
+                      dialog.Button_Reset.PerformClick()
+                      dialog.Button_Apply.PerformClick()
+                  End Sub)
+        click()
+        Assert.Equal(CLng(xr.Wares("ore").Price.Average), smeltery.Price_Buy("ore"))
+        Assert.Equal(58L, smeltery.Price_Sell("ore"))
+    End Sub
+
+    <Fact>
+    Public Sub ShipsLoading_TableForAStationWithoutUpgrades()
+        Dim plant = Build(Alpha, "station_energy_macro", True)
+        Using dialog As New Form_Building With {.station = plant}
+            dialog.SetTable()
+            Assert.Equal(0, user.UpgradesFlags.Count)
+            Assert.True(user.BuildResourcesFlags.Count > 0)
+        End Using
+    End Sub
+End Class
