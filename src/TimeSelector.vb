@@ -155,6 +155,8 @@ Public Class TimeSelector
             ' handler active so the choice is stored and the event raised.
             ComboTimes.Items.RemoveAt(0)
             ComboTimes.Items.Insert(0, Replace(Localize.Text("[6,14]"), "%%1", user.FormatTime(UserTime)))
+            ' Mono keeps index 0 selected through the swap, so the selection is cleared first.
+            ComboTimes.SelectedIndex = -1
             mCanChangeValue = True
             ComboTimes.SelectedIndex = 0
         End If
