@@ -14,6 +14,8 @@ Public Class Form_Time
         ' Stored time is in seconds. Dividing gives hours and CInt rounds, so 5400 becomes 2. A
         ' value outside the slider's 1 to 24 range throws.
         Me.Track_Time.Value = CInt(myTime / 3600)
+        ' An unchanged value raises no ValueChanged, so the label is filled here as well.
+        Track_Time_ValueChanged(Me.Track_Time, EventArgs.Empty)
 
         Me.ClientSize = New Size() With { _
             .Width = Me.Width, _
