@@ -152,6 +152,23 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
+    Public Sub ComplexBalance_OwnPeriodFromTheTimeDialog_ScalesTheBalance()
+        Build(Alpha, "station_metals_macro", True)
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        Dim dialog = XRB.My.MyProject.Forms.Form_Time, label As String = Nothing
+        WhenShown(Sub()
+                      label = dialog.Label_Time.Text
+                      dialog.Track_Time.Value = 2
+                      dialog.Button_Apply.PerformClick()
+                  End Sub)
+        Main.ComplexBalance.TimeSelector.Button_Time.PerformClick()
+        Assert.DoesNotContain("[", label)
+        Assert.Equal(7200, Main.ComplexBalance.TimeSelector.CurrentTime)
+        Assert.Equal(7520.0, Main.ComplexBalance.Economies.Balance("refinedmetals").Debit)
+        Main.ComplexBalance.TimeSelector.ComboTimes.SelectedIndex = 1
+    End Sub
+
+    <Fact>
     Public Sub WarePrice_SetAndResetFromTheStationPage_LeavesTheOtherPrice()
         Dim smeltery = Build(Alpha, "station_metals_macro", True)
         smeltery.Price_Sell("ore") = 58
