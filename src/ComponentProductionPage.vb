@@ -687,7 +687,7 @@ Public Class ComponentProductionPage
     End Sub
 
     Private Sub LabelDescription_Resize(ByVal sender As System.Windows.Forms.Label, ByVal e As System.EventArgs) Handles LabelDescription.Resize
-        Dim g As Graphics = Me.CreateGraphics()
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         ' The text wraps inside the width minus padding and a 20 px margin.
         Dim SizeOfString As SizeF = g.MeasureString(sender.Text, sender.Font, sender.Width - sender.Padding.Left - sender.Padding.Right - 20)
         ' Example: measured height 26 with padding top 3 and bottom 0 gives 26 + 2 + 3 + 0 = 31.
