@@ -22,7 +22,7 @@ Public Class OffersGroup
         ' Add any initialization after the InitializeComponent() call.
         Me.Font = SystemFonts.DialogFont
         Dim group_caption_font As New Font(Me.Font, FontStyle.Bold)
-        Dim g As Graphics = Me.CreateGraphics
+        Dim g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
         ' Eighteen zeros in the dialog font set the price column width.
         Dim text_to_measure As String = New String("0"c, 18)
         Dim dim0 As SizeF = g.MeasureString(text_to_measure, Me.Font)
