@@ -55,13 +55,13 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
-    Public Sub ComplexTreeBalanceAndComponentPages_ShowInTheirPanels()
+    Public Sub ComplexTreeBalanceComponentAndOffers_ShowInTheirPanels()
         ' Mono parents a control's window only if it is made after its parent's.
         Dim parentOf = Function(c As Control) CType(GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("GetParent",
             Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {c.Handle, False}), IntPtr)
         Build(Alpha, "station_metals_macro", True)
         Main.ComplexTree.SelectedItem = Main.SelectedComplex
-        For Each c As Control In {Main.ComplexTree, Main.ComplexBalance.Economies, Main.ComplexBalance.Products, Main.ComplexBalance.TotalPrice, Main.ComponentProduction}
+        For Each c As Control In {Main.ComplexTree, Main.ComplexBalance.Economies, Main.ComplexBalance.Products, Main.ComplexBalance.TotalPrice, Main.ComponentProduction, Main.StationProduction.OffersGroup_Buy}
             Assert.Equal(c.Parent.Handle, parentOf(c))
         Next
     End Sub
