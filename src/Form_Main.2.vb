@@ -505,24 +505,25 @@ Partial Public Class Form_Main
                 .Station = Nothing
                 ' A buildcon with NotDefault = 1 is dropped by key from the zone at the same
                 ' position in StandartGalaxy and in the selected universe's galaxy, and from its
-                ' own zone, so none of these copies keeps it; a missing sector or zone is skipped.
+                ' own zone, so none of these copies keeps it; a missing sector or zone, or one that
+                ' holds no buildcon of that key (often the same zone twice), is skipped.
                 ' Other buildcons only lose their station link.
                 If .NotDefault = 1 Then
                     Dim S = StandartGalaxy.GetSectorByConnection(.Zone.Sector.Key)
                     If Not S Is Nothing Then
                         Dim Z As xr_universe_zone = S.GetZoneByPosition(.Zone.Position)
-                        If Not Z Is Nothing Then
+                        If Not Z Is Nothing AndAlso Z.Buildcons.Contains(.Key) Then
                             Z.Buildcons.Remove(.Key)
                         End If
                     End If
                     S = SelectedUniverse.Galaxy.GetSectorByConnection(.Zone.Sector.Key)
                     If Not S Is Nothing Then
                         Dim Z As xr_universe_zone = S.GetZoneByPosition(.Zone.Position)
-                        If Not Z Is Nothing Then
+                        If Not Z Is Nothing AndAlso Z.Buildcons.Contains(.Key) Then
                             Z.Buildcons.Remove(.Key)
                         End If
                     End If
-                    .Zone.Buildcons.Remove(.Key)
+                    If .Zone.Buildcons.Contains(.Key) Then .Zone.Buildcons.Remove(.Key)
                 End If
             End With
         End If
