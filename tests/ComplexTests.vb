@@ -82,6 +82,20 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
+    Public Sub Station_OnAUserBuildSpot_IsDeletedAndFreesTheSpot()
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Dim zone As xr_universe_zone = xr.StandartGalaxy.Clusters.Item(1).Sectors.Item(1).Zones.Item(1)
+        Dim spot As New xr_universe_buildcon With {.Key = "buildcon" & zone.Buildcons.Count + 1, .NotDefault = 1, .Zone = zone,
+            .Position = New xr_universe_position}
+        zone.Buildcons.Add(spot, spot.Key)
+        plant.Buildcon = spot
+        Main.ComplexTree.SelectedItem = plant
+        Main.Button_Station_Delete.PerformClick()
+        Assert.Equal(0, Main.SelectedComplex.Stations.Count)
+        Assert.False(zone.Buildcons.Contains(spot.Key))
+    End Sub
+
+    <Fact>
     Public Sub Complex_SavedClosedAndLoaded_KeepsStationsStagesBuildSpotPricesAndOffers()
         Dim smeltery = Build(Alpha, "station_metals_macro", True)
         Dim plant = Build(Alpha, "station_energy_macro", False)
