@@ -198,11 +198,12 @@ Partial Public Class Form_Main
             If Not IsNothing(this.Buildcon) Then
                 ' Otherwise the buildcon is looked up again by cluster, sector, zone and buildcon
                 ' key in StandartGalaxy. The pasted station then points to that instance rather
-                ' than to the one carried by the clone.
+                ' than to the one carried by the clone, or to none when the spot is gone (a cut
+                ' station's user build spot).
                 Dim this_buildcon As xr_universe_buildcon = StandartGalaxy.Clusters(this.Buildcon.Zone.Sector.Cluster.Key) _
                     .Sectors(this.Buildcon.Zone.Sector.Key) _
                     .Zones(this.Buildcon.Zone.Key) _
-                    .Buildcons(this.Buildcon.Key)
+                    .Buildcon(this.Buildcon.Key)
                 this.Buildcon = this_buildcon
             End If
         End If
