@@ -82,7 +82,7 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
-    Public Sub Station_OnAUserBuildSpot_IsDeletedAndFreesTheSpot()
+    Public Sub Station_OnAUserBuildSpot_IsCutAndPastedWithoutTheSpot()
         Dim plant = Build(Alpha, "station_energy_macro", False)
         Dim zone As xr_universe_zone = xr.StandartGalaxy.Clusters.Item(1).Sectors.Item(1).Zones.Item(1)
         Dim spot As New xr_universe_buildcon With {.Key = "buildcon" & zone.Buildcons.Count + 1, .NotDefault = 1, .Zone = zone,
@@ -90,9 +90,11 @@ Public Class ComplexTests
         zone.Buildcons.Add(spot, spot.Key)
         plant.Buildcon = spot
         Main.ComplexTree.SelectedItem = plant
-        Main.Button_Station_Delete.PerformClick()
+        Main.Button_Cut.PerformClick()
         Assert.Equal(0, Main.SelectedComplex.Stations.Count)
         Assert.False(zone.Buildcons.Contains(spot.Key))
+        Main.Button_Paste.PerformClick()
+        Assert.Null(CType(Main.SelectedComplex.Stations(1), user_station).Buildcon)
     End Sub
 
     <Fact>
