@@ -13,11 +13,16 @@ Public Module Program
         End Get
     End Property
 
+    ''' <summary>Starts the program once; every test then begins on the standard universe with a new complex.</summary>
     Public Sub Start()
-        If Started Then Return
-        SaveSetting("XRB", "Folders", "GamePath", IO.Path.Combine(Root, "stubs", "game"))
-        Main.Show()
-        Application.DoEvents()
-        Started = True
+        If Not Started Then
+            SaveSetting("XRB", "Folders", "GamePath", IO.Path.Combine(Root, "stubs", "game"))
+            Main.Show()
+            Application.DoEvents()
+            Started = True
+        End If
+        Main.TabMain.SelectedIndex = 0
+        Main.Combo_Universe.SelectedIndex = 0
+        Main.Button_NewComplex.PerformClick()
     End Sub
 End Module
