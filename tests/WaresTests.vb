@@ -102,6 +102,8 @@ Public Class WaresTests
 
     Private Shared Function CopiesPicture(window As Form, over As Control) As Boolean
         Clipboard.Clear()
+        ' Windows cascade across the screen as tests open them; the picture must lie on it.
+        window.Location = Point.Empty
         Cursor.Position = over.PointToScreen(New Point(over.Width \ 2, over.Height \ 2))
         Raise(window, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.C))
         Return Clipboard.ContainsImage()
