@@ -22,6 +22,7 @@ Public Module Program
             Started = True
         End If
         Main.TabMain.SelectedIndex = 0
+        Main.TabComplex.SelectedIndex = 0
         Main.Combo_Universe.SelectedIndex = 0
         Main.Button_NewComplex.PerformClick()
     End Sub
