@@ -252,22 +252,27 @@ Public Class Form_Print
     '''<summary>Sets landscape setting</summary>
     Private Sub Check_Landscape_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_Landscape.CheckedChanged
         printSettings.Printer.Landscape = Check_Landscape.Checked
+        ' Mono leaves PrintableArea empty and draws from the paper's corner, so there the whole
+        ' paper is the printable area; its Bounds are the paper less the margins.
+        Dim paper As Printing.PaperSize = printDoc.PrinterSettings.DefaultPageSettings.PaperSize
+        Dim area As RectangleF = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea
+        If area.IsEmpty Then area = New RectangleF(0, 0, paper.Width, paper.Height)
         If printSettings.Printer.Landscape = True Then
             ' In landscape the printable area is turned by swapping X with Y and width with
             ' height. For example, an area at (25,30) of 800x1050 becomes an area at (30,25) of
             ' 1050x800.
             Dim r As New RectangleF
-            r.X = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea.Y
-            r.Y = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea.X
-            r.Width = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea.Height
-            r.Height = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea.Width
+            r.X = area.Y
+            r.Y = area.X
+            r.Width = area.Height
+            r.Height = area.Width
             printSettings.Printer.PrintableArea = r
-            ' The page size comes from the paper bounds, swapped the same way: bounds of 827x1169
-            ' give a landscape PageSize of 1169x827.
-            printSettings.Printer.PageSize = New SizeF(printDoc.PrinterSettings.DefaultPageSettings.Bounds.Height, printDoc.PrinterSettings.DefaultPageSettings.Bounds.Width)
+            ' The page size comes from the paper size, swapped the same way: paper of 827x1169
+            ' gives a landscape PageSize of 1169x827.
+            printSettings.Printer.PageSize = New SizeF(paper.Height, paper.Width)
         Else
-            printSettings.Printer.PrintableArea = printDoc.PrinterSettings.DefaultPageSettings.PrintableArea
-            printSettings.Printer.PageSize = New SizeF(printDoc.PrinterSettings.DefaultPageSettings.Bounds.Width, printDoc.PrinterSettings.DefaultPageSettings.Bounds.Height)
+            printSettings.Printer.PrintableArea = area
+            printSettings.Printer.PageSize = New SizeF(paper.Width, paper.Height)
         End If
     End Sub
     '''<summary>Sets colorprint setting</summary>

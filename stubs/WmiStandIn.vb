@@ -20,7 +20,9 @@ Public Module WmiStandIn
         ' 3 idle, 4 printing, 7 offline, 2 unknown.
         Private Shared Function StatusOf(ByVal name As String) As Integer
             Try
-                Dim lpstat As Process = Process.Start(New ProcessStartInfo("lpstat", "-p " & name) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim info As New ProcessStartInfo("lpstat", "-p " & name) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+                info.EnvironmentVariables("LC_ALL") = "C"   ' lpstat words its states in the user's language
+                Dim lpstat As Process = Process.Start(info)
                 Dim state As String = lpstat.StandardOutput.ReadToEnd()
                 lpstat.WaitForExit()
                 If state.Contains("disabled") Then Return 7
