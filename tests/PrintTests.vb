@@ -1,0 +1,88 @@
+''' <summary>
+''' Printing through the print dialog, as Button_PrintPreview opens it, on the print host's PDF
+''' printer; the pages go to a preview controller so that they can be counted and looked at.
+''' </summary>
+Public Class PrintTests
+    Private Shared Built As Boolean = False
+
+    ''' <summary>Two stations, every stage used, accepted into the selected complex once.</summary>
+    Public Sub New()
+        Program.Start()
+        If Built Then Return
+        Main.TabMain.SelectedTab = Main.TabPage_Station
+        For Each id As String In {"station_energy_macro", "station_metals_macro"}
+            Main.SelectedStation = user.Station_New(id)
+            Main.StationTree.Station = Main.SelectedStation
+            For Each sequence As user_sequence In Main.SelectedStation.Sequences
+                For Each stage As user_stage In sequence.Stages
+                    stage.Used = True
+                Next
+            Next
+            Main.Button_Accept.PerformClick()
+        Next
+        Built = True
+    End Sub
+
+    Private Shared Function PrintPages(dialog As Form_Print) As Drawing.Printing.PreviewPageInfo()
+        Dim controller As New Drawing.Printing.PreviewPrintController
+        Main.printDoc.PrintController = controller
+        dialog.Button_Print.PerformClick()
+        Return controller.GetPreviewPageInfo()
+    End Function
+
+    ''' <summary>True when the page's top left corner holds anything but white.</summary>
+    Private Shared Function Drawn(page As Drawing.Printing.PreviewPageInfo) As Boolean
+        Dim image As Drawing.Bitmap = page.Image
+        For x As Integer = 0 To 200
+            For y As Integer = 0 To 20
+                If image.GetPixel(x, y).ToArgb <> Drawing.Color.White.ToArgb Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub PrintDialog_ShowsTheInstalledPrinterWithItsStatus()
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        dialog.Show()
+        Try
+            Assert.Equal("PDF", dialog.Combo_Printers.Text)
+            Assert.Equal(xr.Localize.Text("[8,81]"), dialog.Label_Printer_Status.Text)
+        Finally
+            dialog.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Complex_BalanceOfTwoStationsPrintsOnOnePage()
+        Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        dialog.Show()
+        Try
+            dialog.Tab_Print.SelectedIndex = 0
+            dialog.Radio_Complex_Balance.Checked = True
+            Dim pages As Drawing.Printing.PreviewPageInfo() = PrintPages(dialog)
+            Assert.Equal(1, pages.Length)
+            Assert.True(Drawn(pages(0)))
+        Finally
+            dialog.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Station_PrintsProductionAndTableWithoutPreview()
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        dialog.Show()
+        Try
+            For Each mode As RadioButton In {dialog.Radio_S_Production, dialog.Radio_S_Table}
+                dialog.Tab_Print.SelectedIndex = 1
+                mode.Checked = True
+                Dim pages As Drawing.Printing.PreviewPageInfo() = PrintPages(dialog)
+                Assert.Equal(1, pages.Length)
+                Assert.True(Drawn(pages(0)))
+            Next
+        Finally
+            dialog.Close()
+        End Try
+    End Sub
+End Class
