@@ -80,12 +80,13 @@ Public Class Form_PrintPreview
         tbCombo_Pages.SelectedIndex = CurrentPage - 1
     End Sub
 
-    Private Sub Form_PrintPreview_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub Form_PrintPreview_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         Dim s As String
         Dim pp As print_page
 
         ' Activated fires every time the window regains focus, so the preview returns to page 1
-        ' each time.
+        ' each time. Shown sets the first page before the first paint where Activated comes
+        ' later or not at all (Mono, and no window manager).
         CurrentPage = 1
         tbCombo_Pages.Items.Clear()
         If PrintSettings.Print_Station And PrintSettings.Print_StationSettings.Table Then

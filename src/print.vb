@@ -55,6 +55,10 @@ Module print
     '   Событие печати страницы
     Private Sub printDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles printDoc.PrintPage
 
+        ' libgdiplus (Mono) draws text on a printer in points but lines in Display's hundredths of an
+        ' inch; points scaled by 0.72 are hundredths of an inch for both, as Display is on a printer.
+        e.Graphics.Transform = New Drawing2D.Matrix(0.72, 0, 0, 0.72, 0, 0)
+        e.Graphics.PageUnit = GraphicsUnit.Point
         '   Проверка на первоначальную инициализацию страниц
         If Not PagesInitialized Then
             '   Список страниц не загружен - заполняем его
@@ -96,6 +100,7 @@ Module print
         End If
 
         '   Печать страницы с указанным номером
+        e.Graphics.PageUnit = GraphicsUnit.Point    ' the layout above sets Display
         PrintSettings.PageManager(LastPrintingPage + 1).Print(e.Graphics, False)
         LastPrintingPage += 1
 
