@@ -41,7 +41,9 @@ Public Class Form_PrintPreview
         ' one page is listed for it.
         If PrintSettings.Print_Station And PrintSettings.Print_StationSettings.Table Then
             pp = PrintSettings.PageManager.Page(1)
-            print.Draw_BuildTable(g, pp.PrintableArea.X, pp.PrintableArea.Y, New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
+            ' In parentheses the origin goes by value: Draw_BuildTable moves its ByRef dy down the
+            ' table, which would otherwise move the page's printable area at every repaint.
+            print.Draw_BuildTable(g, (pp.PrintableArea.X), (pp.PrintableArea.Y), New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
         Else
             PrintSettings.PageManager.Page(CurrentPage).Print(g, True)
         End If

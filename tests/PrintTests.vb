@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Printing through the print dialog, as Button_PrintPreview opens it, on the print host's PDF
-''' printer; the pages go to a preview controller so that they can be counted and looked at.
+''' printer (the file is read back with poppler's tools) or to a preview controller, whose pages
+''' can be counted and looked at.
 ''' </summary>
 Public Class PrintTests
     Private Shared Built As Boolean = False
@@ -41,6 +42,14 @@ Public Class PrintTests
         Return False
     End Function
 
+    ''' <summary>Runs a poppler tool and returns what it prints.</summary>
+    Private Shared Function Run(command As String, arguments As String) As String
+        Dim info As New Diagnostics.ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        Using tool As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Return tool.StandardOutput.ReadToEnd()
+        End Using
+    End Function
+
     <Fact>
     Public Sub PrintDialog_ShowsTheInstalledPrinterWithItsStatus()
         Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
@@ -54,19 +63,29 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub Complex_BalanceOfTwoStationsPrintsOnOnePage()
+    Public Sub Complex_BalanceOfTwoStationsPrintsOnOnePdfPage()
         Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+        Dim folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim since As Date = Date.Now.AddSeconds(-1)
         Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
         dialog.Show()
         Try
             dialog.Tab_Print.SelectedIndex = 0
             dialog.Radio_Complex_Balance.Checked = True
-            Dim pages As Drawing.Printing.PreviewPageInfo() = PrintPages(dialog)
-            Assert.Equal(1, pages.Length)
-            Assert.True(Drawn(pages(0)))
+            Main.printDoc.PrintController = New Drawing.Printing.StandardPrintController
+            dialog.Button_Print.PerformClick()
         Finally
             dialog.Close()
         End Try
+        Dim pdf As String = Nothing
+        For wait As Integer = 1 To 60
+            If IO.Directory.Exists(folder) Then pdf = IO.Directory.GetFiles(folder, "*.pdf").FirstOrDefault(Function(f) IO.File.GetLastWriteTime(f) >= since)
+            If pdf IsNot Nothing AndAlso Run("pdfinfo", """" & pdf & """").Contains("Pages:") Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Matches("Pages:\s+1\n", Run("pdfinfo", """" & pdf & """"))
+        Dim text As String = Run("pdftotext", "-enc UTF-8 """ & pdf & """ -")
+        Assert.Contains(xr.Localize.Text("[8,22]") & ":" & Main.SelectedComplex.Name, text)
     End Sub
 
     <Fact>
@@ -82,6 +101,25 @@ Public Class PrintTests
                 Assert.True(Drawn(pages(0)))
             Next
         Finally
+            dialog.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Station_TablePreviewOpensOnItsPageAndStaysAtTheTop()
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        Dim preview As Form_PrintPreview = XRB.My.MyProject.Forms.Form_PrintPreview
+        dialog.Show()
+        Try
+            dialog.Tab_Print.SelectedIndex = 1
+            dialog.Radio_S_Table.Checked = True
+            preview.Show()
+            Application.DoEvents()
+            preview.Panel_Preview.Refresh()
+            Assert.Equal(1, preview.tbCombo_Pages.Items.Count)
+            Assert.Equal(0.0F, Main.PrintSettings.PageManager(1).PrintableArea.Y)
+        Finally
+            preview.Close()
             dialog.Close()
         End Try
     End Sub

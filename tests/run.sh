@@ -11,6 +11,7 @@ xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/bin/Debug/net48/XRB
 rc=${PIPESTATUS[0]}
 set -e
 summary=$(grep -o "Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*" "$log" | tail -1)
+rm -f "$log"
 read -r total errors failed skipped <<< "$(echo "$summary" | grep -o "[0-9]\+" | tr '\n' ' ')"
 echo "$((total - errors - failed - skipped)) passed, $((errors + failed)) failed"
 exit $rc
