@@ -4,24 +4,39 @@
 ''' can be counted and looked at.
 ''' </summary>
 Public Class PrintTests
-    Private Shared Built As Boolean = False
+    Implements IDisposable
+    Private ReadOnly Before As user_complex
+    Private ReadOnly BeforeStation As user_station
 
-    ''' <summary>Two stations, every stage used, accepted into the selected complex once.</summary>
+    ''' <summary>
+    ''' Selects a complex of two stations, every stage used, each added as Button_Accept adds a new
+    ''' station (Complex_AddStation); the last one is the selected station.
+    ''' </summary>
     Public Sub New()
         Program.Start()
-        If Built Then Return
-        Main.TabMain.SelectedTab = Main.TabPage_Station
+        Before = Main.SelectedComplex
+        BeforeStation = Main.SelectedStation
+        Main.SelectedComplex = New user_complex With {.Name = "Print test"}
         For Each id As String In {"station_energy_macro", "station_metals_macro"}
-            Main.SelectedStation = user.Station_New(id)
-            Main.StationTree.Station = Main.SelectedStation
-            For Each sequence As user_sequence In Main.SelectedStation.Sequences
+            Dim station As user_station = user.Station_New(id)
+            For Each sequence As user_sequence In station.Sequences
                 For Each stage As user_stage In sequence.Stages
                     stage.Used = True
                 Next
             Next
-            Main.Button_Accept.PerformClick()
+            station.Complex = Main.SelectedComplex
+            Main.SelectedComplex.Stations.Add(station, station.Key)
+            Main.SelectedComplex.InitializeProduction()
+            Main.SelectedStation = station
         Next
-        Built = True
+        ' The build table of the whole station, not only of its new stages.
+        Main.Check_Building_ForNew.Checked = False
+    End Sub
+
+    ''' <summary>Gives the program back its selection, so the other tests find it as it was.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Main.SelectedComplex = Before
+        Main.SelectedStation = BeforeStation
     End Sub
 
     Private Shared Function PrintPages(dialog As Form_Print) As Drawing.Printing.PreviewPageInfo()
