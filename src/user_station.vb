@@ -2982,6 +2982,7 @@ Public Class user_station
                     If Price > ware.Price.Max Then Price = ware.Price.Max
                     tmpPrice.Buy = Price
                 Else
+                    tmpPrice.Buy = 0
                     If tmpPrice.Sell = 0 Then
                         Prices.Remove(tmpPrice.WareId)
                         If Prices.Count = 0 Then Prices = Nothing
@@ -3052,6 +3053,7 @@ Public Class user_station
                     If Price > ware.Price.Max Then Price = ware.Price.Max
                     tmpPrice.Sell = Price
                 Else
+                    tmpPrice.Sell = 0
                     If tmpPrice.Buy = 0 Then
                         Prices.Remove(tmpPrice.WareId)
                         If Prices.Count = 0 Then Prices = Nothing
