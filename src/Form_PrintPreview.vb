@@ -41,7 +41,9 @@ Public Class Form_PrintPreview
         ' one page is listed for it.
         If PrintSettings.Print_Station And PrintSettings.Print_StationSettings.Table Then
             pp = PrintSettings.PageManager.Page(1)
-            print.Draw_BuildTable(g, pp.PrintableArea.X, pp.PrintableArea.Y, New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
+            ' In parentheses the origin goes by value: Draw_BuildTable moves its ByRef dy down the
+            ' table, which would otherwise move the page's printable area at every repaint.
+            print.Draw_BuildTable(g, (pp.PrintableArea.X), (pp.PrintableArea.Y), New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
         Else
             PrintSettings.PageManager.Page(CurrentPage).Print(g, True)
         End If
@@ -80,12 +82,13 @@ Public Class Form_PrintPreview
         tbCombo_Pages.SelectedIndex = CurrentPage - 1
     End Sub
 
-    Private Sub Form_PrintPreview_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub Form_PrintPreview_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         Dim s As String
         Dim pp As print_page
 
         ' Activated fires every time the window regains focus, so the preview returns to page 1
-        ' each time.
+        ' each time. Shown sets the first page before the first paint where Activated comes
+        ' later or not at all (Mono, and no window manager).
         CurrentPage = 1
         tbCombo_Pages.Items.Clear()
         If PrintSettings.Print_Station And PrintSettings.Print_StationSettings.Table Then
