@@ -29,6 +29,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub OnFabricsButton_SwitchesIdleFabricsOfTheSelectedStationOn()
         Main.TabMain.SelectedIndex = 1
+        Main.ComboBox_Builders.SelectedIndex = -1
         Main.ComboBox_Builders.SelectedIndex = 0
         Main.Button_StagesAll.PerformClick()
         Main.Button_Accept.PerformClick()
