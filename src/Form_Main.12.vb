@@ -145,8 +145,10 @@ Partial Public Class Form_Main
 
 #Region "Stations"
     Private Sub Button_Station_New_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Station_New.Click
-        ' Clearing the selection before switching to the second tab opens the station page empty.
+        ' Clearing the selection and the tree before switching to the second tab opens the station
+        ' page on a new station.
         Me.SelectedStation = Nothing
+        StationTree.Station = Nothing
         TabMain.SelectedIndex = 1
     End Sub
     Private Sub Button_Station_Property_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Station_Property.Click

@@ -526,6 +526,7 @@ Partial Public Class Form_Main
             End With
         End If
         Complex.Stations.Remove(Station.Key)
+        Complex.InitializeProduction()
         Me.ComplexTree.RemoveStation(Station)
         Complex.IsChanged = True
         Station = Nothing

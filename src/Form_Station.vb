@@ -99,14 +99,14 @@ Public Class Form_Station
 
             Me.Text = xr.Localize.Text("[2,32]: ") & StationName
 
-            mStation = Station_Universe.Station
+            mStation = Station_Universe.Station.Clone()
 
             mCanChangeValue = False
             mCanChangeValue = True
         ElseIf TypeOf (Station) Is user_station Then
             Me.Text = xr.Localize.Text("[2,12]: ") & xr.Get_Lang(Station.name)
 
-            mStation = Station
+            mStation = Station.Clone()
 
             mCanChangeValue = False
             mCanChangeValue = True

@@ -11,6 +11,7 @@ Public Class Form_Time
         Me.Button_Cancel.Text = xr.Localize.Text("[3,41]")
         Me.Button_Apply.Text = xr.Localize.Text("[3,40]")
 
+        myTime = user_interface.UserTime
         ' Stored time is in seconds. Dividing gives hours and CInt rounds, so 5400 becomes 2. A
         ' value outside the slider's 1 to 24 range throws.
         Me.Track_Time.Value = CInt(myTime / 3600)

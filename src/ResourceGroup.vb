@@ -391,7 +391,8 @@ Public Class ResourceGroup
     'Se cambió el precio planeado de una mercancía
     Private Sub WarePriceChanged()
         ' Selecting index 0 runs the combo handler, which refreshes all items and raises
-        ' PriceChanged. If index 0 is already selected, no change event fires.
+        ' PriceChanged. If index 0 is already selected, no change event fires, so it is called.
+        If ComboPrice.SelectedIndex = 0 Then ComboPrice_SelectedIndexChanged(ComboPrice, EventArgs.Empty)
         ComboPrice.SelectedIndex = 0
     End Sub
 

@@ -413,8 +413,8 @@ Public Class StationBalancePage
   Dim Name As String = StationName.ItemText
   If Not IsNothing(mStation) Then
    mStation.Name = Name
-   ' The name control already shows the new text, so the station is only marked as changed and not
-   ' refreshed.
+   ' The name control already shows the new text; the tree row reads the name again.
+   mStation.NeedRefreshTree = True
    mStation.HasChanged = True
   End If
  End Sub

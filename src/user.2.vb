@@ -57,6 +57,8 @@ Partial Module user
                 If Station.SecondaryUsed(xrResource.Ware) Then WaresUsed = WaresUsed + Amount
             Next xrResource
 
+            ' With none of the secondary wares used there is no secondary effect.
+            If WaresUsed = 0 Then Return 0
             '
             ' Can't work with 0 values.
             '

@@ -67,8 +67,10 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
-    Public Sub Station_CopyPasteAndCut_KeepTheComplexAndTheWareMap()
+    Public Sub Station_CopyPasteAndCut_KeepTheComplexAndItsTotals()
         Dim plant = Build(Alpha, "station_energy_macro", False)
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        Dim total As Long = Main.ComplexBalance.TotalPrice.Price
         Main.ComplexTree.SelectedItem = plant
         Main.Button_Copy.PerformClick()
         Main.Button_Paste.PerformClick()
@@ -77,8 +79,41 @@ Public Class ComplexTests
         Main.Button_Cut.PerformClick()
         Assert.Equal(1, Main.SelectedComplex.Stations.Count)
         Assert.Null(Main.SelectedComplex.Station(plant.Key))
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        Assert.Equal(total, Main.ComplexBalance.TotalPrice.Price)
         Main.Button_Paste.PerformClick()
         Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+    End Sub
+
+    <Fact>
+    Public Sub NewStationButton_OpensANewStationToAdd()
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Main.ComplexTree.SelectedItem = plant
+        Main.Button_Station_New.PerformClick()
+        Assert.NotEqual(plant.Key, Main.SelectedStation.Key)
+        Assert.Equal(xr.Localize.Text("[3,33]"), Main.Button_Accept.Text)
+        Main.Button_Accept.PerformClick()
+        Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+    End Sub
+
+    <Fact>
+    Public Sub StationRenamedOnItsBalancePage_RenamesItsTreeRow()
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Main.ComplexTree.SelectedItem = plant
+        Dim box = Main.StationBalance.StationName.TextName
+        box.Text = "Helios Alpha"
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+        Dim row = CType(Main.ComplexTree.Controls.Find("station_" & plant.Key, True)(0), StationGroup)
+        Assert.Equal("Helios Alpha", row.LabelStation.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SecondaryResourceUnticked_GivesNoSecondaryBonus()
+        Dim farm = Build(Beta, "station_food_macro", True)
+        farm.SecondaryUsed("ice") = True
+        Dim used = farm.Balance_New(3600)("foodrations").Debit
+        farm.SecondaryUsed("ice") = False
+        Assert.Equal(used - 1500.0, farm.Balance_New(3600)("foodrations").Debit)
     End Sub
 
     <Fact>
@@ -171,6 +206,7 @@ Public Class ComplexTests
     Public Sub ComplexBalance_OwnPeriodFromTheTimeDialog_ScalesTheBalance()
         Build(Alpha, "station_metals_macro", True)
         Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        user_interface.UserTime = 36000
         Dim dialog = XRB.My.MyProject.Forms.Form_Time, label As String = Nothing
         WhenShown(Sub()
                       label = dialog.Label_Time.Text
@@ -178,14 +214,14 @@ Public Class ComplexTests
                       dialog.Button_Apply.PerformClick()
                   End Sub)
         Main.ComplexBalance.TimeSelector.Button_Time.PerformClick()
-        Assert.DoesNotContain("[", label)
+        Assert.Equal(xr.Localize.Text("[2,30]: ") & user.FormatTime(36000), label)
         Assert.Equal(7200, Main.ComplexBalance.TimeSelector.CurrentTime)
         Assert.Equal(7520.0, Main.ComplexBalance.Economies.Balance("refinedmetals").Debit)
         Main.ComplexBalance.TimeSelector.ComboTimes.SelectedIndex = 1
     End Sub
 
     <Fact>
-    Public Sub WarePrice_SetAndResetFromTheStationPage_LeavesTheOtherPrice()
+    Public Sub WarePrice_SetAndResetFromTheStationPage_LeavesTheOtherPriceAndSumsTheGroup()
         Dim smeltery = Build(Alpha, "station_metals_macro", True)
         smeltery.Price_Sell("ore") = 58
         Main.ComplexTree.SelectedItem = smeltery
@@ -205,6 +241,10 @@ Public Class ComplexTests
         click()
         Assert.Equal(CLng(xr.Wares("ore").Price.Average), smeltery.Price_Buy("ore"))
         Assert.Equal(58L, smeltery.Price_Sell("ore"))
+        Dim shown As Long = Main.StationBalance.Resources.SummaryPrice
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
+        Main.ComplexTree.SelectedItem = smeltery
+        Assert.Equal(Main.StationBalance.Resources.SummaryPrice, shown)
     End Sub
 
     <Fact>

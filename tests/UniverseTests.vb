@@ -127,15 +127,28 @@ Public Class UniverseTests
     End Sub
 
     <Fact>
-    Public Sub StationWindow_AcceptMarksTheUniverseChangedAndKeepsItSelected()
+    Public Sub StationWindow_CancelKeepsTheStation_AcceptMarksTheUniverseChangedAndKeepsItSelected()
         Dim universe = Main.SelectedUniverse
         MapClick(Of xr_universe_cluster)("Cluster01_connection")
         MapClick(Of xr_universe_sector)("Sector01_connection")
         MapClick(Of xr_universe_zone)("Zone01_connection")
+        Dim npc As xr_universe_npc_station = Nothing, stage As user_stage = Nothing
+        Later(Sub()
+                  Dim window = XRB.My.MyProject.Forms.Form_Station
+                  npc = window.Station
+                  Dim stages As Collection = CType(window.Tree.Station.Sequences(1), user_sequence).Stages
+                  stage = stages(stages.Count)
+                  stage.Used = Not stage.Used
+                  window.Button_Close.PerformClick()
+              End Sub)
+        MapClick(Of xr_universe_npc_station)(Nothing, 2)
+        Assert.Null(Failure)
+        Assert.NotEqual(stage.Used, npc.Station(stage.Sequence.Id)(stage.Index).Used)
+        Assert.False(universe.HasChanged)
         Later(Sub()
                   Dim window = XRB.My.MyProject.Forms.Form_Station
                   Assert.False(window.Button_Accept.Enabled)
-                  CType(window.Station, xr_universe_npc_station).Station.HasChanged = True
+                  window.Tree.Station.HasChanged = True
                   window.Button_Accept.PerformClick()
               End Sub)
         MapClick(Of xr_universe_npc_station)(Nothing, 2)
