@@ -34,8 +34,12 @@ Public Class Form_PrintPreview
         g.Transform = m
         g.Clear(Color.DarkGray)
         g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
+        ' The page is laid out unscaled, and libgdiplus draws text wider under a scale, where it
+        ' wraps and loses its second line; so the page is drawn unscaled and then scaled as a picture.
+        Dim image As New Bitmap(CInt(page_size.Width), CInt(page_size.Height))
+        Dim pg As Graphics = Graphics.FromImage(image)
         Dim pp As print_page
-        print.DrawPage(g)
+        print.DrawPage(pg)
 
         ' Building-table mode always draws page 1's printable area and ignores CurrentPage; only
         ' one page is listed for it.
@@ -43,10 +47,12 @@ Public Class Form_PrintPreview
             pp = PrintSettings.PageManager.Page(1)
             ' In parentheses the origin goes by value: Draw_BuildTable moves its ByRef dy down the
             ' table, which would otherwise move the page's printable area at every repaint.
-            print.Draw_BuildTable(g, (pp.PrintableArea.X), (pp.PrintableArea.Y), New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
+            print.Draw_BuildTable(pg, (pp.PrintableArea.X), (pp.PrintableArea.Y), New Font("Arial", 8), PrintSettings.Printer.ColorPrint)
         Else
-            PrintSettings.PageManager.Page(CurrentPage).Print(g, True)
+            PrintSettings.PageManager.Page(CurrentPage).Print(pg, True)
         End If
+        g.DrawImage(image, 0, 0)
+        pg.Dispose() : image.Dispose()
         ' Later drawing on this Graphics must not inherit the preview scale.
         g.ResetTransform()
     End Sub

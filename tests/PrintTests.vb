@@ -138,4 +138,35 @@ Public Class PrintTests
             dialog.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Complex_BalancePreviewShowsTheWholeTwoWordName()
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        Dim preview As Form_PrintPreview = XRB.My.MyProject.Forms.Form_PrintPreview
+        Main.SelectedComplex.Name = "Orbit Forge"
+        dialog.Show()
+        Try
+            dialog.Tab_Print.SelectedIndex = 0
+            dialog.Radio_Complex_Balance.Checked = True
+            preview.Show()
+            Application.DoEvents()
+            preview.Panel_Preview.Refresh()
+            Dim shot As New Drawing.Bitmap(preview.Panel_Preview.Width, preview.Panel_Preview.Height)
+            Using g As Drawing.Graphics = Drawing.Graphics.FromImage(shot)
+                g.CopyFromScreen(preview.Panel_Preview.PointToScreen(Drawing.Point.Empty), Drawing.Point.Empty, shot.Size)
+            End Using
+            ' Read off the screen: the white page gives the preview's scale, and the name is the
+            ' first line's green text, as wide as measured on the preview form (wrapped, only
+            ' "Orbit" stayed).
+            Dim white As Integer() = Enumerable.Range(0, shot.Width).Where(Function(x) shot.GetPixel(x, shot.Height \ 2).ToArgb = Drawing.Color.White.ToArgb).ToArray
+            Dim scale As Single = white.Length / Main.PrintSettings.Printer.PageSize.Width
+            Dim top As Integer = Enumerable.Range(0, shot.Height).First(Function(y) shot.GetPixel(shot.Width \ 2, y).ToArgb = Drawing.Color.White.ToArgb)
+            Dim green As Integer() = (From x In Enumerable.Range(0, shot.Width) From y In Enumerable.Range(top, CInt(12 * scale)) Let c = shot.GetPixel(x, y) Where c.G > c.R + 30 AndAlso c.G > c.B + 30 Select x).ToArray
+            Dim width As Single = preview.CreateGraphics.MeasureString(Main.SelectedComplex.Name, New Drawing.Font("Arial", 10)).Width
+            Assert.True(green.Max - green.Min >= 0.8 * width * scale, $"{green.Max - green.Min} px of {width * scale}")
+        Finally
+            preview.Close()
+            dialog.Close()
+        End Try
+    End Sub
 End Class
