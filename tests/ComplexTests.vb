@@ -75,6 +75,7 @@ Public Class ComplexTests
         Main.Button_Copy.PerformClick()
         Main.Button_Paste.PerformClick()
         Assert.Equal(2, Main.SelectedComplex.Stations.Count)
+        Main.ComplexTree.SelectedItem = Main.SelectedComplex
         Main.ComplexTree.SelectedItem = plant
         Main.Button_Cut.PerformClick()
         Assert.Equal(1, Main.SelectedComplex.Stations.Count)
@@ -101,10 +102,13 @@ Public Class ComplexTests
         Dim plant = Build(Alpha, "station_energy_macro", False)
         Main.ComplexTree.SelectedItem = plant
         Dim box = Main.StationBalance.StationName.TextName
-        box.Text = "Helios Alpha"
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
         Dim row = CType(Main.ComplexTree.Controls.Find("station_" & plant.Key, True)(0), StationGroup)
-        Assert.Equal("Helios Alpha", row.LabelStation.Text)
+        ' The first name after a build reaches the row anyway, while the row is still to be drawn.
+        For Each name As String In {"Helios", "Helios Alpha"}
+            box.Text = name
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(name, row.LabelStation.Text)
+        Next
     End Sub
 
     <Fact>
@@ -241,10 +245,8 @@ Public Class ComplexTests
         click()
         Assert.Equal(CLng(xr.Wares("ore").Price.Average), smeltery.Price_Buy("ore"))
         Assert.Equal(58L, smeltery.Price_Sell("ore"))
-        Dim shown As Long = Main.StationBalance.Resources.SummaryPrice
-        Main.ComplexTree.SelectedItem = Main.SelectedComplex
-        Main.ComplexTree.SelectedItem = smeltery
-        Assert.Equal(Main.StationBalance.Resources.SummaryPrice, shown)
+        Dim group = Main.StationBalance.Resources
+        Assert.Equal(group.Controls.OfType(Of ResourceItem).Sum(Function(r) r.Price), group.SummaryPrice)
     End Sub
 
     <Fact>
