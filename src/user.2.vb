@@ -57,12 +57,11 @@ Partial Module user
                 If Station.SecondaryUsed(xrResource.Ware) Then WaresUsed = WaresUsed + Amount
             Next xrResource
 
-            ' With none of the secondary wares used there is no secondary effect.
-            If WaresUsed = 0 Then Return 0
             '
-            ' Can't work with 0 values.
+            ' Can't work with 0 values: with none of the secondary wares used there is no
+            ' secondary effect.
             '
-            If WaresTotal = 0 Or WaresUsed = 0 Then GoTo Return1
+            If WaresTotal = 0 Or WaresUsed = 0 Then Return 0
 
             '
             ' Set the effect off the rate of the commodities available.
