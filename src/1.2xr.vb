@@ -50,6 +50,7 @@ Partial Module xr
                     ' Stations added to a builder before the parse error stay in its collection.
                     ' Only the returned list is dropped.
                     ResultCollection = Nothing
+                    XReader.Close()
                     Return Nothing
                 End Try
                 ' IsStartElement skips end tags and other node types, so only opening elements
@@ -122,6 +123,7 @@ Partial Module xr
         XReader.WhitespaceHandling = WhitespaceHandling.None
         Dim ConnectionCollection As New Collection 'of String
 
+        Try
         For Each Builder As xr_builder In Builders
             For Each Station As xr_station In Builder.Buildmodule.Stations
                 If InStr(FilePath, Station.Id) <> 0 Then
@@ -146,7 +148,7 @@ Partial Module xr
 
                         Select Case XReader.Name
                             Case "macro"
-                                Station.Macro = XReader.GetAttribute("name")
+                                If Not IsNothing(XReader.GetAttribute("name")) Then Station.Macro = XReader.GetAttribute("name")
 
                             Case "identification"
                                 Station.Name = XReader.GetAttribute("name")
@@ -162,6 +164,7 @@ Partial Module xr
                                     SequenceId = XReader.GetAttribute("sequence")
                                     StageId = XReader.GetAttribute("stage")
                                     BuildGroup = XReader.GetAttribute("group")
+                                    IsPrimaryComponent = False
 
                                     ' Stage numbers in sequence A are raised by one, so stage="2"
                                     ' is stored under key "3". A connection without a <build>
@@ -188,8 +191,8 @@ Partial Module xr
                                         TempSequence.Stages.Add(TempStage, StageId)
                                         TempStage = TempSequence.Item(StageId)
                                         ' Primary is decided only when a stage is first created,
-                                        ' from its tags attribute. Components added to an existing
-                                        ' stage reuse whatever value was set last.
+                                        ' from its tags attribute. A connection joining an
+                                        ' existing stage stays non-primary.
                                         If Not IsNothing(XReader.GetAttribute("tags")) Then IsPrimaryComponent = True Else IsPrimaryComponent = False
                                     End If
                                     XReader.Read()
@@ -289,8 +292,9 @@ Partial Module xr
                 Station.Initialize()
             Next Station
         Next Builder
-
+        Finally
         If Not IsNothing(XReader) Then XReader.Close()
+        End Try
         Return True
     End Function
 
@@ -324,6 +328,7 @@ Partial Module xr
                 XReader.Read()
             Catch e As XmlException
                 MsgBox(Localize.Text("[1001,301]: ") & ControlChars.Lf & e.Message, MsgBoxStyle.Critical)
+                XReader.Close()
                 Return Nothing
             End Try
 
@@ -333,7 +338,7 @@ Partial Module xr
                 Case "macro"
                     Dim Value As String = XReader.GetAttribute("name")
                     ' A macro element without a name attribute leaves the earlier station macro in
-                    ' place. Read_Station would overwrite it with Nothing.
+                    ' place. Read_Station does the same.
                     If (IsNothing(Value)) Then Continue Do
                     TempStation.Macro = Value
 
