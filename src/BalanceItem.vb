@@ -107,7 +107,6 @@ Public Class BalanceItem
 
         Select Case D
             Case Is > 0
-                If D = 0.3 Then Stop
                 LabelDebit.ForeColor = Color.Green
                 LabelDebit.Text = DText
             Case Is < 0
