@@ -218,8 +218,10 @@ Public Class ComplexBalancePage
     ''' </summary>
     Private Sub PriceChanged()
 
-        Dim mProductsPrice As Long = Products.SummaryPrice
-        Dim mResourcesPrice As Long = Resources.SummaryPrice
+        Dim mProductsPrice As Long = 0
+        If Products.Visible Then mProductsPrice = Products.SummaryPrice
+        Dim mResourcesPrice As Long = 0
+        If Resources.Visible Then mResourcesPrice = Resources.SummaryPrice
 
         With ProductsPrice
             .Price = mProductsPrice
