@@ -554,7 +554,7 @@ Public Class ComponentProductionPage
 
         'Total
         With TotalPrice
-            .Price = ProductsPrice + PrimaryPrice + SecondaryPrice
+            .Price = ProductsPrice + If(Primary.Visible, PrimaryPrice, 0) + If(Secondary.Visible, SecondaryPrice, 0)
 
             .Refresh()
         End With
@@ -584,7 +584,7 @@ Public Class ComponentProductionPage
         End With
 
 
-        Dim PrimaryPrice As Long = Primary.SummaryPrice
+        Dim PrimaryPrice As Long = If(Primary.Visible, Primary.SummaryPrice, 0)
 
         With Me.PrimaryPrice
             .Price = PrimaryPrice
