@@ -11,9 +11,9 @@ Public Class Form_About
     Private Sub Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sAll As String = ""
 
-        ' %%1 becomes Major.MajorRevision and %%2 becomes Build, so Major 2, MajorRevision 0,
+        ' %%1 becomes Major.Minor and %%2 becomes Build, so Major 2, Minor 0,
         ' Build 5 gives "2.0" and "5".
-        sVersionName = Replace(Replace(xr.Localize.Text("[1,20]"), "%%1", My.Application.Info.Version.Major & "." & CInt(My.Application.Info.Version.MajorRevision)), "%%2", My.Application.Info.Version.Build)
+        sVersionName = Replace(Replace(xr.Localize.Text("[1,20]"), "%%1", My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor), "%%2", My.Application.Info.Version.Build)
 
         sAll = sVersionName & vbLf & vbLf
         sAll = sAll & xr.Localize.Text("[2,33]: ") & sIdea & vbLf
