@@ -67,7 +67,7 @@ Public Class Form_Import
         
         ' Shrink the client height to end at the button panel plus the bottom padding. With the
         ' designer layout that is 223 + 36 + 10 = 269 instead of 325.
-        Me.ClientSize = New Size() With {.Width = Me.Width, .Height = Panel_Buttons.Top + Panel_Buttons.Height + Me.Padding.Bottom}
+        Me.ClientSize = New Size() With {.Width = Me.ClientSize.Width, .Height = Panel_Buttons.Top + Panel_Buttons.Height + Me.Padding.Bottom}
 
     End Sub
 

@@ -19,7 +19,7 @@ Public Class Form_Time
         Track_Time_ValueChanged(Me.Track_Time, EventArgs.Empty)
 
         Me.ClientSize = New Size() With { _
-            .Width = Me.Width, _
+            .Width = Me.ClientSize.Width, _
             .Height = Me.Panel_Buttons.Top + Me.Panel_Buttons.Height + Me.Padding.Bottom _
         }
     End Sub

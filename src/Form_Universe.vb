@@ -37,7 +37,7 @@ Public Class Form_Universe
         ' La police système
         Me.Font = SystemFonts.DialogFont
         ' On ajuste la taille du formulaire
-        Me.ClientSize = New Size With {.Width = Me.Width, .Height = Me.Padding.Top + Me.Group_Universe.Height + Me.Panel_Separator.Height + Me.Group_NPC.Height + Me.Panel_Buttons.Height + Me.Padding.Bottom}
+        Me.ClientSize = New Size With {.Width = Me.ClientSize.Width, .Height = Me.Padding.Top + Me.Group_Universe.Height + Me.Panel_Separator.Height + Me.Group_NPC.Height + Me.Panel_Buttons.Height + Me.Padding.Bottom}
         ' Localisation du formulaire
         SetFormLocalization()
         ' Paramètre initiaux
