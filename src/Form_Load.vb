@@ -32,7 +32,7 @@ Public Class Form_Load
 
         Dim VersionText As String
         VersionText = My.Application.Info.Version.Major & "." & _
-            CInt(My.Application.Info.Version.MajorRevision)
+            CInt(My.Application.Info.Version.Minor)
         Dim buildText As String
         buildText = My.Application.Info.Version.Build
 
