@@ -133,6 +133,8 @@ Partial Public Class Form_Main
 				End If
 				Graph.DrawRectangle(myPen, wStationRect)
 				Graph.FillRectangle(RectBrush, wStationRect)
+				RectBrush.Dispose()
+				myPen.Dispose()
 				'si es un astillero dibujamos el logo
 				If (station.Station IsNot Nothing) Then
 					If station.Station.IsShipyard Then
@@ -176,7 +178,7 @@ Partial Public Class Form_Main
 						Continue For
 					End If
 				End If
-				If user_interface.WithNPCStations_Ware Then
+				If user_interface.WithNPCStations_Ware AndAlso station.Station IsNot Nothing Then
 					Dim CurrentTime As Integer = Me.TimeSelector_Ware.CurrentTime
 					Dim WareBalance As Collection = Nothing
 					If user_interface.BalanceByOffers_Ware Then
@@ -247,6 +249,8 @@ Partial Public Class Form_Main
 					End If
 					Graph.DrawRectangle(myPen, wStationRect)
 					Graph.FillRectangle(RectBrush, wStationRect)
+					RectBrush.Dispose()
+					myPen.Dispose()
 					'si es un astillero dibujamos el logo
 					If (station.Station IsNot Nothing) Then
 						If station.Station.IsShipyard Then
@@ -284,7 +288,7 @@ Partial Public Class Form_Main
 							Continue For
 						End If
 					End If
-					If user_interface.WithNPCStations_Ware Then
+					If user_interface.WithNPCStations_Ware AndAlso station.Station IsNot Nothing Then
 						Dim CurrentTime As Integer = Me.TimeSelector_Ware.CurrentTime
 						Dim WareBalance As Collection = Nothing
 						If user_interface.BalanceByOffers_Ware Then
@@ -346,6 +350,8 @@ Partial Public Class Form_Main
 
 					Graph.DrawLine(RectPen2, wStationRect.X, wStationRect.Y, wStationRect.X + wStationRect.Width, wStationRect.Y + wStationRect.Height)
 					Graph.DrawLine(RectPen2, wStationRect.X, wStationRect.Y + wStationRect.Height, wStationRect.X + wStationRect.Width, wStationRect.Y)
+					RectPen.Dispose()
+					RectPen2.Dispose()
 
 					wStationRect.X += Graph.VisibleClipBounds.Width / 2!
 					wStationRect.Y += Graph.VisibleClipBounds.Height / 2!
@@ -370,6 +376,7 @@ Partial Public Class Form_Main
 							TextBrush = Brushes.LightGreen
 					End Select
 					Graph.DrawRectangle(RectPen, wStationRect)
+					RectPen.Dispose()
 					Graph.FillRectangle(RectBrush, wStationRect)
 					'si es un astillero dibujamos el logo
 					If (ThisStation.IsShipyard) Then
@@ -430,6 +437,8 @@ Partial Public Class Form_Main
 					End If
 				End If
 			Next
+			myFont.Dispose()
+			numFormat.Dispose()
 		End If
 		' The transform is reset so later drawing on the same buffer starts untransformed.
 		Graph.ResetTransform()
