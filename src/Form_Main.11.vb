@@ -600,7 +600,8 @@ Partial Public Class Form_Main
                 UniverseWareContext = BufferedGraphicsManager.Current
                 ' A new buffer sized to the panel is allocated on every paint and freed straight
                 ' after rendering, so nothing is kept between paints.
-                UniverseWareBuffer = UniverseWareContext.Allocate(.CreateGraphics, .DisplayRectangle)
+                Dim targetGraphics As Graphics = .CreateGraphics
+                UniverseWareBuffer = UniverseWareContext.Allocate(targetGraphics, .DisplayRectangle)
 
                 Select Case WareMap_View
 
@@ -658,8 +659,9 @@ Partial Public Class Form_Main
 
                 End Select
 
-                UniverseWareBuffer.Render(.CreateGraphics)
+                UniverseWareBuffer.Render(targetGraphics)
                 UniverseWareBuffer.Dispose()
+                targetGraphics.Dispose()
                 UniverseWareContext.Dispose()
 
             End With
