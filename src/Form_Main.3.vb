@@ -321,6 +321,7 @@ Partial Public Class Form_Main
             .Hide()
             .Complex = Complex
             .Refresh()
+            RemoveHandler .WareSelected, AddressOf WareSelected
             AddHandler .WareSelected, AddressOf WareSelected
             .Show()
 
@@ -346,6 +347,7 @@ Partial Public Class Form_Main
                 .Hide()
                 .Station = Station
                 .Refresh()
+                RemoveHandler .WareSelected, AddressOf WareSelected
                 AddHandler .WareSelected, AddressOf WareSelected
                 .Show()
 
@@ -469,6 +471,7 @@ Partial Public Class Form_Main
 
                 .Hide()
                 .Station = Station
+                RemoveHandler .WareSelected, AddressOf WareSelected
                 AddHandler .WareSelected, AddressOf WareSelected
                 .Show()
 
@@ -517,6 +520,7 @@ Partial Public Class Form_Main
                 ' value.
                 .ForNewOnly = Check_Building_ForNew.Checked
                 .Station = Station
+                RemoveHandler .WareSelected, AddressOf WareSelected
                 AddHandler .WareSelected, AddressOf WareSelected
                 .Show()
 
@@ -553,6 +557,7 @@ Partial Public Class Form_Main
 
                 .Hide()
                 .Level = Sequence
+                RemoveHandler .WareSelected, AddressOf WareSelected
                 AddHandler .WareSelected, AddressOf WareSelected
                 .Show()
 
@@ -608,6 +613,7 @@ Partial Public Class Form_Main
             .Station = Me.StationTree.Station
             .ForNewOnly = Check_Building_ForNew.Checked
             .Level = Sequence
+            RemoveHandler .WareSelected, AddressOf WareSelected
             AddHandler .WareSelected, AddressOf WareSelected
             .Show()
 
@@ -643,6 +649,7 @@ Partial Public Class Form_Main
                 .Hide()
                 .Level = Stage
                 .Refresh()
+                RemoveHandler .WareSelected, AddressOf WareSelected
                 AddHandler .WareSelected, AddressOf WareSelected
                 .Show()
 
@@ -690,6 +697,7 @@ Partial Public Class Form_Main
             .ForNewOnly = False
             .Level = Stage
             .Refresh()
+            RemoveHandler .WareSelected, AddressOf WareSelected
             AddHandler .WareSelected, AddressOf WareSelected
             .Show()
 
@@ -720,6 +728,7 @@ Partial Public Class Form_Main
             .Station = SelectedStation
             .SelectedProduct = Me.StationTree.SelectedProduct
             .Component = Component
+            RemoveHandler .WareSelected, AddressOf WareSelected
             AddHandler .WareSelected, AddressOf WareSelected
             .Show()
 
@@ -747,6 +756,7 @@ Partial Public Class Form_Main
             .ForNewOnly = False
             .Level = Component
             .Refresh()
+            RemoveHandler .WareSelected, AddressOf WareSelected
             AddHandler .WareSelected, AddressOf WareSelected
             .Show()
 
@@ -865,6 +875,8 @@ Partial Public Class Form_Main
             ' which gives a line with a dotted border.
             g.DrawLines(Pen1, points)
             g.DrawLines(Pen2, points)
+            Pen1.Dispose()
+            Pen2.Dispose()
         Next
         'Рисуем кластеры
         Dim LabelFormat As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
@@ -903,6 +915,9 @@ Partial Public Class Form_Main
             g.FillEllipse(Brush, Square)
             g.DrawEllipse(Pen1, Square)
             g.DrawEllipse(Pen2, Square)
+            Brush.Dispose()
+            Pen1.Dispose()
+            Pen2.Dispose()
             'Написание имён кластеров
             Dim LabelSize As SizeF = g.MeasureString(ClusterName, LabelFont)
             Dim LabelX As Integer = Square.X + Square.Width / 2
@@ -925,9 +940,10 @@ Partial Public Class Form_Main
                 Square2.Height = PointR2 * 2
                 Dim Brush2 As New SolidBrush(Color.Yellow)
                 g.FillEllipse(Brush2, Square2)
+                Brush2.Dispose()
             End If
             'Если нужно - отображаем сферы поиска специалистов
-            If DrawJumpways = True And Cluster.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
+            If DrawJumpways = True AndAlso Cluster.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
                 Dim SpecialistFont As New Font(Me.Universe_Map_Panel.Font, FontStyle.Bold)
                 Dim StrSize As SizeF = g.MeasureString("s", SpecialistFont)
                 Dim StrFormat As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
@@ -935,6 +951,7 @@ Partial Public Class Form_Main
                 g.FillRectangle(Brushes.Black, Square.Left - StrSize.Width, Square.Top - StrSize.Height, StrSize.Width, StrSize.Height)
                 g.DrawString("s", SpecialistFont, Brushes.Cyan, Square.Left - StrSize.Width / 2, Square.Top - StrSize.Height / 2, StrFormat)
                 SpecialistFont.Dispose()
+                StrFormat.Dispose()
             End If
 
             'Проверяем, есть ли в секторах кластера отмеченные станции, тоже их отображаем
@@ -967,6 +984,7 @@ Partial Public Class Form_Main
                                         Dim Pen As New Pen(Brushes.Black, 4)
                                         g.DrawPolygon(Pen, Coordinates_Ship)
                                         g.FillPolygon(Brushes.White, Coordinates_Ship)
+                                        Pen.Dispose()
 
                                     End If
 
@@ -995,6 +1013,8 @@ Partial Public Class Form_Main
         ' The transform is reset so later drawing on this buffer starts from untranslated
         ' coordinates.
         g.ResetTransform()
+        LabelFormat.Dispose()
+        LabelFont.Dispose()
     End Sub
 
 #End Region
