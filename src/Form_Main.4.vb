@@ -192,12 +192,15 @@ Partial Public Class Form_Main
                     If pn2 Then
                         Dim AdjCap As CustomLineCap = New AdjustableArrowCap(3, 3)
                         Dpn.CustomEndCap = AdjCap
+                        AdjCap.Dispose()
                     End If
                     pn2 = Not pn2
 
                     G.DrawLine(Dpn, pPoints(j), pPoints(j + 1))
+                    Dpn.Dispose()
 
                 Next j
+                pn.Dispose()
             Next SHw
 
             Dim format As New StringFormat
@@ -254,6 +257,9 @@ Partial Public Class Form_Main
                 G.FillEllipse(SectorBrush, RectSector)
                 G.DrawEllipse(rPen, RectSector)
                 G.DrawEllipse(rPenOwner, RectSector)
+                SectorBrush.Dispose()
+                rPen.Dispose()
+                rPenOwner.Dispose()
 
                 Dim _TextSize As SizeF = G.MeasureString(_Secname, MapFont)
                 Dim _TextPointX As Integer = CInt(RectSector.X + RectSector.Width / 2)
@@ -276,12 +282,13 @@ Partial Public Class Form_Main
                     RectStation.Height = _StationCircleStep * 2
                     Dim YellowStation As SolidBrush = New SolidBrush(Color.Yellow)
                     G.FillEllipse(YellowStation, RectStation)
+                    YellowStation.Dispose()
                 End If
 
-                ' This uses And, not AndAlso, so HasSpecialist and
-                ' Combo_Specialists.SelectedItem.Id are evaluated even when bShowSpecialists is
-                ' False.
-                If bShowSpecialists And s.HasSpecialist(CStr(Combo_Specialists.SelectedItem.Id)) Then
+                ' This uses AndAlso, so HasSpecialist and
+                ' Combo_Specialists.SelectedItem.Id are evaluated only when bShowSpecialists is
+                ' True and an item is selected.
+                If bShowSpecialists AndAlso Combo_Specialists.SelectedItem IsNot Nothing AndAlso s.HasSpecialist(CStr(Combo_Specialists.SelectedItem.Id)) Then
                     Dim DataFont As Font = New Font(Me.Universe_Map_Panel.Font, FontStyle.Bold)
                     Dim TextSize As SizeF = G.MeasureString("s", DataFont)
                     Dim numberFormat As New StringFormat
@@ -307,6 +314,7 @@ Partial Public Class Form_Main
                     Dim O As Point() = New Point() {O1, O2, O3}
                     Dim OBlack As Pen = New Pen(Brushes.Black, 4)
                     G.DrawPolygon(OBlack, O)
+                    OBlack.Dispose()
                     G.FillPolygon(Brushes.White, O)
 
                 End If
@@ -323,6 +331,8 @@ Partial Public Class Form_Main
                 Map_Objects.Add(SectorObject)
 
             Next s
+            format.Dispose()
+            MapFont.Dispose()
 
         End If
 
