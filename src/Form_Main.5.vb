@@ -209,6 +209,7 @@ Partial Public Class Form_Main
                                 Dim stift As New Pen(RingRandFarbe, 2)
                                 stift.DashStyle = Drawing2D.DashStyle.Dot
                                 g.DrawEllipse(stift, ZoneRect)
+                                stift.Dispose()
                                 ZoneRect.X += CSng(g.VisibleClipBounds.Width) / 2
                                 ZoneRect.Y += CSng(g.VisibleClipBounds.Height) / 2
 
@@ -236,6 +237,7 @@ Partial Public Class Form_Main
                                 Dim stift As New Pen(RingRandFarbe, 2)
                                 stift.DashStyle = Drawing2D.DashStyle.Dot
                                 g.DrawRectangle(stift, ZoneRect)
+                                stift.Dispose()
                                 ZoneRect.X += CSng(g.VisibleClipBounds.Width) / 2
                                 ZoneRect.Y += CSng(g.VisibleClipBounds.Height) / 2
 
@@ -260,6 +262,7 @@ Partial Public Class Form_Main
                                     Dim stift As New Pen(RingRandFarbe, 2)
                                     stift.DashStyle = Drawing2D.DashStyle.Dot
                                     g.DrawEllipse(stift, ZoneRect)
+                                    stift.Dispose()
                                     ZoneRect.X += CSng(g.VisibleClipBounds.Width) / 2
                                     ZoneRect.Y += CSng(g.VisibleClipBounds.Height) / 2
 
@@ -277,6 +280,7 @@ Partial Public Class Form_Main
                                     Dim stift As New Pen(RingRandFarbe, 2)
                                     stift.DashStyle = Drawing2D.DashStyle.Dot
                                     g.DrawRectangle(stift, ZoneRect)
+                                    stift.Dispose()
                                     ZoneRect.X += CSng(g.VisibleClipBounds.Width) / 2
                                     ZoneRect.Y += CSng(g.VisibleClipBounds.Height) / 2
 
@@ -304,11 +308,11 @@ Partial Public Class Form_Main
                                     For TubeObnC = 1 To TubeObnCunt
                                         With DirectCast(Zone.SplinetubesPoints.Item(TubeObnC), xr_universe_position)
 
-                                            DrawTubeX = CSng(.X / ASW)
+                                            DrawTubeX = CSng(.X / ASW) + DrawCenterX
                                             If Map_VerticalAxis = VerticalAxis.XZ Then
-                                                DrawTubeY = -.Z / ASW
+                                                DrawTubeY = -.Z / ASW + DrawCenterY
                                             Else
-                                                DrawTubeY = -.Y / ASW
+                                                DrawTubeY = -.Y / ASW + DrawCenterY
                                             End If
 
                                             TubeObnJ += 1
@@ -325,7 +329,7 @@ Partial Public Class Form_Main
                                                 If ADrawBox.X > DrawTubeX Then
                                                     Dim XPlus As Single = ADrawBox.X
                                                     ADrawBox.X = DrawTubeX
-                                                    If XPlus - DrawTubeX > ADrawBox.Width Then ADrawBox.Width = XPlus - DrawTubeX
+                                                    ADrawBox.Width += XPlus - ADrawBox.X
                                                 Else
                                                     If DrawTubeX - ADrawBox.X > ADrawBox.Width Then ADrawBox.Width = DrawTubeX - ADrawBox.X
                                                 End If
@@ -333,7 +337,7 @@ Partial Public Class Form_Main
                                                 If ADrawBox.Y > DrawTubeY Then
                                                     Dim YPlus As Single = ADrawBox.Y
                                                     ADrawBox.Y = DrawTubeY
-                                                    If YPlus - DrawTubeY > ADrawBox.Height Then ADrawBox.Height = YPlus - DrawTubeY
+                                                    ADrawBox.Height += YPlus - ADrawBox.Y
                                                 Else
                                                     If DrawTubeY - ADrawBox.Y > ADrawBox.Height Then ADrawBox.Height = DrawTubeY - ADrawBox.Y
                                                 End If
@@ -345,7 +349,8 @@ Partial Public Class Form_Main
 
                                 Dim stift As New Pen(RingRandFarbe, 2)
                                 stift.DashStyle = Drawing2D.DashStyle.Dot
-                                g.DrawLines(stift, TubePoints)
+                                If TubePoints IsNot Nothing AndAlso TubePoints.Length > 1 Then g.DrawLines(stift, TubePoints)
+                                stift.Dispose()
                                 ADrawBox.X += CSng(g.VisibleClipBounds.Width) / 2
                                 ADrawBox.Y += CSng(g.VisibleClipBounds.Height) / 2
 
@@ -401,10 +406,13 @@ Partial Public Class Form_Main
                         If Collor = True Then
                             Dim bla As New AdjustableArrowCap(3, 3)
                             DrawStift.CustomEndCap = bla
+                            bla.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
+                        DrawStift.Dispose()
                     Next
+                    Stift.Dispose()
 
 
                 Else
@@ -486,10 +494,13 @@ Partial Public Class Form_Main
                         If Collor = True Then
                             Dim bla As New AdjustableArrowCap(3, 3)
                             DrawStift.CustomEndCap = bla
+                            bla.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
+                        DrawStift.Dispose()
                     Next
+                    Stift.Dispose()
                 End If
 
             Next
@@ -548,6 +559,9 @@ Partial Public Class Form_Main
                 g.FillEllipse(SphereBrush, PlanetRectangle)
                 g.DrawEllipse(Stift, PlanetRectangle)
                 g.DrawEllipse(Stift2, PlanetRectangle)
+                SphereBrush.Dispose()
+                Stift.Dispose()
+                Stift2.Dispose()
 
 
                 Dim textsize As SizeF = g.MeasureString(Name, SystemFont)
@@ -573,7 +587,7 @@ Partial Public Class Form_Main
                     g.FillEllipse(SphereBrush2, PlanetRectangle2)
                 End If
 
-                If DisplaySearchSpecialist And Planet.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
+                If DisplaySearchSpecialist AndAlso Planet.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
                     Dim MA As New Font(Universe_Map_Panel.Font, FontStyle.Bold)
                     Dim Size As SizeF = g.MeasureString("s", MA)
                     Dim F As New StringFormat()
@@ -611,6 +625,8 @@ Partial Public Class Form_Main
                     g.FillPolygon(Brushes.White, DrawDreieck)
                 End If
             Next
+            SystemFont.Dispose()
+            Formatierung.Dispose()
         End If
         ' This also runs when the sector was not found, so the next drawing on this Graphics
         ' starts untransformed.
