@@ -166,7 +166,7 @@ Partial Public Class Form_Main
                 Cursor.Width = gateScale * 2
                 Cursor.Height = gateScale * 2
 
-                Dim DrawColor As Brush = New SolidBrush(Color.LightGreen)
+                Dim DrawColor As Brush = Brushes.LightGreen
                 Dim Pen_Frame As Pen = Nothing
                 Dim Pen_Content As Pen = Nothing
                 Select Case Gate.WayType
@@ -215,6 +215,9 @@ Partial Public Class Form_Main
                         Pen_Content.CustomStartCap = LineCap
                         g.DrawLine(Pen_Content, X - 2, Y, X + gateScale * 2 + 1, Y)
                 End Select
+                Pen_Frame.Dispose()
+                Pen_Content.Dispose()
+                ArrowCap.Dispose()
 
                 ' Converts the rectangle from drawing space to panel coordinates for hit testing.
                 ' Only half the panel size is added; the pan offset Map_MouseDx is not part of the
@@ -263,6 +266,8 @@ Partial Public Class Form_Main
                     Cursor.Y += g.VisibleClipBounds.Height / 2
 
                     Map_Objects.Add(New map_object With {.CursorRect = Cursor, .Tag = Jump})
+                    Pen_Frame.Dispose()
+                    Pen_Content.Dispose()
 
                 ElseIf TypeOf (obj) Is xr_universe_wormhole Then
                     Dim Hole As xr_universe_wormhole = obj
@@ -296,6 +301,8 @@ Partial Public Class Form_Main
                     Cursor.Y += g.VisibleClipBounds.Height / 2
 
                     Map_Objects.Add(New map_object With {.CursorRect = Cursor, .Tag = Hole})
+                    Pen_Frame.Dispose()
+                    Pen_Content.Dispose()
 
                 End If
             Next
@@ -333,6 +340,8 @@ Partial Public Class Form_Main
                 ' The fill covers the inner half of the 3 pixel frame, leaving a thinner border.
                 g.DrawRectangle(Pen_Frame, Cursor)
                 g.FillRectangle(DrawColor, Cursor)
+                Pen_Frame.Dispose()
+                DrawColor.Dispose()
 
                 ' Black shipyard triangle, inset 1 pixel inside the square on each side.
                 If NPCStation.Station IsNot Nothing AndAlso NPCStation.Station.IsShipyard Then
@@ -365,7 +374,7 @@ Partial Public Class Form_Main
 
                 ' The badge appears only when GroupSearchSpecialists was enabled above, which
                 ' needs a selected non-standard galaxy, and the check box is ticked.
-                If SearchSpecialist = True And NPCStation.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
+                If SearchSpecialist = True AndAlso NPCStation.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
                     Dim NewFont As Font = New Font(Universe_Map_Panel.Font, FontStyle.Bold)
                     TextSize = g.MeasureString("s", NewFont)
                     ' A black square sized to the bold "s" is painted first so the letter,
@@ -417,6 +426,8 @@ Partial Public Class Form_Main
 
                 g.DrawRectangle(Pen_Frame, Cursor)
                 g.FillRectangle(DrawColor, Cursor)
+                Pen_Frame.Dispose()
+                DrawColor.Dispose()
 
                 If NPCStation.Station IsNot Nothing AndAlso NPCStation.Station.IsShipyard Then
                     Dim Triangle(2) As Point
@@ -441,7 +452,7 @@ Partial Public Class Form_Main
                 g.DrawString(T, Draw_Font, TextColor, TextX, TextY + 3, Draw_Format)
 
                 ' Unlike the loop above, this badge is yellow-green and has no black backing.
-                If SearchSpecialist = True And NPCStation.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
+                If SearchSpecialist = True AndAlso NPCStation.HasSpecialist(Combo_Specialists.SelectedItem.Id) Then
                     TextColor = Brushes.YellowGreen
                     Dim NewFont As Font = New Font(Universe_Map_Panel.Font, FontStyle.Bold)
                     TextSize = g.MeasureString("s", NewFont)
@@ -492,6 +503,8 @@ Partial Public Class Form_Main
                     g.DrawLine(Pen_Frame, Cursor.X, Cursor.Y + Cursor.Height, Cursor.X + Cursor.Width, Cursor.Y)
                     g.DrawLine(Pen_Content, Cursor.X, Cursor.Y, Cursor.X + Cursor.Width, Cursor.Y + Cursor.Height)
                     g.DrawLine(Pen_Content, Cursor.X, Cursor.Y + Cursor.Height, Cursor.X + Cursor.Width, Cursor.Y)
+                    Pen_Frame.Dispose()
+                    Pen_Content.Dispose()
 
                     Cursor.X += g.VisibleClipBounds.Width / 2
                     Cursor.Y += g.VisibleClipBounds.Height / 2
@@ -521,6 +534,7 @@ Partial Public Class Form_Main
                     End Select
 
                     g.DrawRectangle(FrameColor, Cursor)
+                    FrameColor.Dispose()
                     g.FillRectangle(DrawColor, Cursor)
 
                     If UserStation.IsShipyard Then
@@ -548,6 +562,9 @@ Partial Public Class Form_Main
                 End If
 
             Next
+
+            Draw_Font.Dispose()
+            Draw_Format.Dispose()
 
         End If
 
@@ -580,6 +597,8 @@ Partial Public Class Form_Main
 
         g.DrawLine(DrawPen, 0, -MapHeight / 2, 0, MapHeight / 2)
         g.DrawString(V_Axis, DrawFont, DrawBrush, 2, -MapHeight / 2 + 10)
+        DrawFont.Dispose()
+        DrawPen.Dispose()
 
     End Sub
 
