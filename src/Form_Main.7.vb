@@ -44,6 +44,7 @@ Partial Public Class Form_Main
                                 ' The handler is called directly with no event arguments so the
                                 ' map is redrawn at once for the new view.
                                 Me.Universe_Map_Panel_Paint(sender, Nothing)
+                                Exit For
                             Case Map_Views.Cluster
                                 ' Ç˙â.ńĺęňîđ + Ěĺí˙ĺě đĺćčě ďđîńěîňđŕ (ńĺęňîđű)
                                 Me.Map_Currents.SectorKey = .Tag.Key
@@ -51,6 +52,7 @@ Partial Public Class Form_Main
                                 Me.Map_ResetView()
                                 Me.Map_View = Map_Views.Sector
                                 Me.Universe_Map_Panel_Paint(sender, Nothing)
+                                Exit For
                             Case Map_Views.Sector
                                 ' Ç˙â.çîíó + Ěĺí˙ĺě đĺćčě ďđîńěîňđŕ (çîíŕ)
                                 If TypeOf .Tag Is xr_universe_zone Then
@@ -58,6 +60,7 @@ Partial Public Class Form_Main
                                     Me.Map_ResetView()
                                     Me.Map_View = Map_Views.Zone
                                     Me.Universe_Map_Panel_Paint(sender, Nothing)
+                                    Exit For
                                 End If
                             Case Map_Views.Zone
                                 ' Äîáŕâë.âëŕäĺëĺöŕ čëč íĺéňđŕëüí.ńňŕíöčţ!
@@ -71,6 +74,7 @@ Partial Public Class Form_Main
                                         Me.SelectedStation.Buildcon = site
                                         Me.Map_View = Map_Views.Zone
                                         Me.Universe_Map_Panel_Paint(sender, Nothing)
+                                        Exit For
                                     End If
                                 End If
                         End Select
