@@ -18,7 +18,8 @@ Partial Public Class Form_Main
 
                 ' Drawing goes to an off-screen buffer and is shown in one Render call, so the
                 ' panel never shows a half-drawn map.
-                UniverseBuffer = UniverseContext.Allocate(.CreateGraphics(), .DisplayRectangle)
+                Dim PanelGraphics As Graphics = .CreateGraphics()
+                UniverseBuffer = UniverseContext.Allocate(PanelGraphics, .DisplayRectangle)
                 Select Case Map_View
                     Case Map_Views.Galaxy : Universe_DrawGalaxy(UniverseBuffer)
                     Case Map_Views.Cluster : Universe_DrawCluster(UniverseBuffer, Map_Currents.ClusterKey)
@@ -26,9 +27,10 @@ Partial Public Class Form_Main
                     Case Map_Views.Zone : Universe_DrawZone(UniverseBuffer, Map_Currents.ZoneKey)
                 End Select
 
-                UniverseBuffer.Render(.CreateGraphics())
+                UniverseBuffer.Render(PanelGraphics)
 
                 UniverseBuffer.Dispose()
+                PanelGraphics.Dispose()
                 UniverseContext.Dispose()
                 ' Gives the map panel focus after every redraw.
                 .Focus()
@@ -184,6 +186,8 @@ Partial Public Class Form_Main
                 ' DrawLines needs at least two points, so each jump way is expected to list two or
                 ' more destination clusters.
                 .DrawLines(PgLine, LinkPosition)
+                PgLine.Dispose()
+                PgLine2.Dispose()
             Next
 
             '╔════════════════════════════════════════════════════════════════════════════╗
@@ -218,6 +222,9 @@ Partial Public Class Form_Main
                 .FillEllipse(CenterBrush, DimRect)
                 .DrawEllipse(CenterPen, DimRect)
                 .DrawEllipse(SidePen, DimRect)
+                CenterBrush.Dispose()
+                CenterPen.Dispose()
+                SidePen.Dispose()
 
                 Dim TextSize As SizeF = .MeasureString(SectorName, LabelFont)
                 Dim LabelPosX As Integer = DimRect.X + (DimRect.Width / 2.0!)
@@ -237,6 +244,7 @@ Partial Public Class Form_Main
                                                         .Height = ChipRadius * 2}
                     Dim ChipBrush As New SolidBrush(Color.Yellow)
                     .FillEllipse(ChipBrush, ChipRect)
+                    ChipBrush.Dispose()
                 End If
                 ' Only the centring part of the transform is added back, turning the marker
                 ' rectangle into panel coordinates for the hit list. The pan offset
@@ -298,6 +306,7 @@ Partial Public Class Form_Main
                     Next
                 End If
             Next
+            LabelFont.Dispose()
             ' The transform is cleared so later drawing on the same Graphics starts from panel
             ' coordinates again.
             .ResetTransform()
@@ -482,6 +491,7 @@ Partial Public Class Form_Main
                     For SecLine As Integer = 0 To LinkPosition.Count - 2
                         .DrawLine(PgLine, LinkPosition(SecLine), LinkPosition(SecLine + 1))
                     Next
+                    PgLine.Dispose()
                 Next
 
                 '╔════════════════════════════════════════════════════════════════════════════╗
@@ -529,6 +539,9 @@ Partial Public Class Form_Main
                     .FillEllipse(CenterBrush, DimRect)
                     .DrawEllipse(CenterPen, DimRect)
                     .DrawEllipse(SidePen, DimRect)
+                    CenterBrush.Dispose()
+                    CenterPen.Dispose()
+                    SidePen.Dispose()
 
                     Dim TextSize As SizeF = .MeasureString(SectorName, LabelFont)
                     Dim LabelPosX As Integer = DimRect.X + (DimRect.Width / 2.0!)
@@ -544,6 +557,7 @@ Partial Public Class Form_Main
                                                             .Height = ChipRadius * 2}
                         Dim ChipBrush As New SolidBrush(Color.Yellow)
                         .FillEllipse(ChipBrush, ChipRect)
+                        ChipBrush.Dispose()
                     End If
 
                     ' Only the centring part of the transform is added back, turning the marker
@@ -601,6 +615,7 @@ Partial Public Class Form_Main
                         Next
                     End If
                 Next
+                LabelFont.Dispose()
             End If
             ' The transform is cleared so later drawing on the same Graphics starts from panel
             ' coordinates again.
