@@ -216,6 +216,7 @@ Partial Public Class Form_Main
         For N As Integer = 0 To Points.Count - 2
           Context.DrawLine(Linienstil, Points(N), Points(N + 1))
         Next
+        Linienstil.Dispose()
 
       Next
 
@@ -343,9 +344,8 @@ Partial Public Class Form_Main
                         WareMap_Objects.Add(DrawObject)
                       End If
 
-                    ' Tube points are scaled as they stand, with no region or sector-centre
-                    ' offset. Box grows to the bounding rectangle of all points and serves as the
-                    ' hit area.
+                    ' Tube points are scaled and placed from the region's point. Box grows to the
+                    ' bounding rectangle of all points and serves as the hit area.
                     Case "splinetube"
 
                       Dim Points() As PointF = Nothing
@@ -356,11 +356,11 @@ Partial Public Class Form_Main
                       If Region.SplinetubesPoints.Count > 0 Then
                         For N As Integer = 1 To Region.SplinetubesPoints.Count
                           Dim Position As xr_universe_position = CType(Region.SplinetubesPoints.Item(N), xr_universe_position)
-                          XP_Offset = CSng(Position.X / Map_Scale)
+                          XP_Offset = CSng(Position.X / Map_Scale) + XP
                           If WareMap_VerticalAxis = VerticalAxis.Z Then
-                            YP_Offset = -CSng(Position.Z / Map_Scale)
+                            YP_Offset = -CSng(Position.Z / Map_Scale) + YP
                           Else
-                            YP_Offset = -CSng(Position.Y / Map_Scale)
+                            YP_Offset = -CSng(Position.Y / Map_Scale) + YP
                           End If
 
                           Punkt_N += 1
@@ -371,12 +371,12 @@ Partial Public Class Form_Main
                             Box.Y = CInt(YP_Offset)
 
                           Else
-                            ' When a point lies left of the box, X moves and the width must cover
-                            ' the old left edge. Example: box X=10, W=5, point 4 gives X=4, W=6.
+                            ' When a point lies left of the box, X moves and the width must keep
+                            ' the old right edge. Example: box X=10, W=5, point 4 gives X=4, W=11.
                             If Box.X > XP_Offset Then
                               Dim AltX As Single = Box.X
                               Box.X = CInt(XP_Offset)
-                              If AltX - XP_Offset > Box.Width Then Box.Width = CInt(AltX - XP_Offset)
+                              Box.Width = CInt(AltX - Box.X) + Box.Width
 
                             Else
                               If XP_Offset - Box.X > Box.Width Then Box.Width = CInt(XP_Offset - Box.X)
@@ -385,7 +385,7 @@ Partial Public Class Form_Main
                             If Box.Y > YP_Offset Then
                               Dim AltY As Single = Box.Y
                               Box.Y = CInt(YP_Offset)
-                              If AltY - YP_Offset > Box.Height Then Box.Height = CInt(AltY - YP_Offset)
+                              Box.Height = CInt(AltY - Box.Y) + Box.Height
                             Else
                               If YP_Offset - Box.Y > Box.Height Then Box.Height = CInt(YP_Offset - Box.Y)
                             End If
@@ -395,7 +395,9 @@ Partial Public Class Form_Main
                       End If
                       Dim RegionStil As Pen = New Pen(Brushes.Green, 2)
                       RegionStil.DashStyle = Drawing2D.DashStyle.Dot
-                      Context.DrawLines(RegionStil, Points)
+                      If Points IsNot Nothing AndAlso Points.Length > 1 Then
+                        Context.DrawLines(RegionStil, Points)
+                      End If
                       Box.X = CInt(Box.X + Context.VisibleClipBounds.Width / 2)
                       Box.Y = CInt(Box.Y + Context.VisibleClipBounds.Height / 2)
 
@@ -459,6 +461,9 @@ Partial Public Class Form_Main
         Context.FillEllipse(SolidBrush_Sektor, Box)
         Context.DrawEllipse(Pen_Sektor, Box)
         Context.DrawEllipse(Pen_Sektor_HG, Box)
+        SolidBrush_Sektor.Dispose()
+        Pen_Sektor.Dispose()
+        Pen_Sektor_HG.Dispose()
 
         Dim Font_Groesse As SizeF = Context.MeasureString(ZoneName, ZoneFont)
         Dim boxt As Integer = CInt(Box.X + (Box.Width / 2))
@@ -479,6 +484,7 @@ Partial Public Class Form_Main
           ZoneBase.Height = BaseRadius * 2
           Dim BaseSector As SolidBrush = New SolidBrush(Color.Yellow)
           Context.FillEllipse(BaseSector, ZoneBase)
+          BaseSector.Dispose()
 
 
         End If
@@ -542,6 +548,7 @@ Partial Public Class Form_Main
 
 
       Next
+      ZoneFont.Dispose()
 
     End If
 
