@@ -25,7 +25,10 @@ Public Class Form_NPC_Station
 
             Dim Text As String = New String("a", 30)
             Text = "Расчётное время: "
-            Dim Size As SizeF = .CreateGraphics.MeasureString(Text, .Font)
+            Dim Size As SizeF
+            Using G As Graphics = .CreateGraphics
+                Size = G.MeasureString(Text, .Font)
+            End Using
             Dim SubWidth As Integer = Size.Width
 
             Dim SubHeight As Integer = Size.Height + 2
@@ -223,8 +226,8 @@ Public Class Form_NPC_Station
         Next
     End Sub
     ''' <summary>
-    ''' StBalance is not read here. The balance text of each storage row is written by
-    ''' StBalanceGroup_Change.
+    ''' The balance text of each storage row is filled from StBalance by
+    ''' StBalanceGroup_Change once the rows are built.
     ''' </summary>
     Private Sub StBalanceGroup(ByVal Storages As Collection, ByVal StBalance As StoragesBalance, ByVal Container As Panel)
         Dim Panel_Group As Panel = ControlAdd_Storages_Group("cargo", "Хранилища (по типу груза)", True, Container)
@@ -235,6 +238,7 @@ Public Class Form_NPC_Station
 
             ControlAdd_Storage_Item(IId, ITextName, xStorage.Type, CInt(xStorage.Cargo), IMaxValue, True, Panel_Group)
         Next
+        If Not IsNothing(StBalance) Then StBalanceGroup_Change(Storages, StBalance, Container)
     End Sub
     Private Sub StBalanceGroup222(ByVal Storages As Collection, ByVal StBalance As StoragesBalance, ByVal Container As Panel)
         Dim Panel_Group As Panel = ControlAdd_Storages_Group("cargo", "Хранилища (по типу груза)", True, Container)
