@@ -74,6 +74,9 @@ Public Class Form_Reputation
     Private Sub FillFactions()
         ' Hidden during the rebuild so the panel isn't redrawn for every added entry.
         Me.Panel_Reputation.Hide()
+        For i As Integer = Me.Panel_Reputation.Controls.Count - 1 To 0 Step -1
+            Me.Panel_Reputation.Controls(i).Dispose()
+        Next
         Me.Panel_Reputation.Controls.Clear()
 
         If Me.factionsSortedList IsNot Nothing Then
