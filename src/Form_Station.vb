@@ -52,6 +52,7 @@ Public Class Form_Station
                 Clipboard.SetImage(memoryImage)
 
                 g.Dispose()
+                formGraphics.Dispose()
 
                 e.Handled = True
             End If
