@@ -17,7 +17,7 @@ Partial Public Class Form_WarePrice
     '*******************************************************************************************************************************
 
     Private Sub Me_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If (Ware Is Nothing) Or (Station Is Nothing) Then Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        If (Ware Is Nothing) Or (Station Is Nothing) Then Me.DialogResult = Windows.Forms.DialogResult.Cancel : Exit Sub
         SetFormLocalization()
         Me.Font = SystemFonts.DialogFont
         Me.Text = xr.Get_Lang(Ware.Name)
@@ -42,6 +42,7 @@ Partial Public Class Form_WarePrice
             ' The TrackBar throws if Value lies outside Minimum to Maximum, so the stored price
             ' must be within the ware's price range.
             .Value = Value
+            TrackBar_Price_ValueChanged(TrackBar_Price, EventArgs.Empty)
         End With
 
     End Sub
