@@ -33,6 +33,7 @@ Public Class LevelBuildPage
         End Set
     End Property
 
+    Private mHasUpgrades As Boolean = True
     Private mStation As user_station = Nothing
     Public Property Station() As user_station
         Get
@@ -157,6 +158,7 @@ Public Class LevelBuildPage
 
             ' Сформировать группу необходимых улучшений для постройки
             Dim SummaryUpgradesPrice As Long = 0
+            mHasUpgrades = Upgrades IsNot Nothing
             ' With no upgrades, the upgrade rows are hidden and SummaryUpgradesPrice stays 0, so
             ' the totals equal the build resources alone.
             If Upgrades IsNot Nothing Then
@@ -238,7 +240,7 @@ Public Class LevelBuildPage
             .Price = CLng(BuildResSummPrice * 1.15)
             .Refresh()
         End With
-        Dim UpgradesSummPrice As Long = Upgrades.SummaryPrice
+        Dim UpgradesSummPrice As Long = If(mHasUpgrades, Upgrades.SummaryPrice, 0L)
         With Me.UpgradesPrice
             .Price = UpgradesSummPrice
             .Refresh()
