@@ -398,8 +398,10 @@ Public Class LevelProductionPage
       With Secondary
          .Factor = time
          .Refresh()
-         secondary_price = .SummaryPrice
-         .SetCargoVolumes(volumes)
+         If UseSecondaryResource() Then
+            secondary_price = .SummaryPrice
+            .SetCargoVolumes(volumes)
+         End If
 
          With SecondaryPrice
             .Price = secondary_price
