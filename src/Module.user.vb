@@ -346,10 +346,12 @@ Partial Module user
                         ' Reads one node at a time until a node named complex is reached, normally
                         ' the closing tag. Each pass yields to the UI so that CancelOperation can
                         ' be set while loading.
+                        Dim skipped As Boolean = False
                         Do
                             Application.DoEvents()
                             If CancelOperation Then Return OperationStatus.Canceled
-                            .Read()
+                            If Not skipped Then .Read()
+                            skipped = False
                             If .IsStartElement Then
                                 Select Case .Name
 
@@ -383,7 +385,7 @@ Partial Module user
                                         ' counting as an error.
                                         Dim xml_report As OperationStatus = ReadStation(reader, station, False)
                                         If xml_report <> OperationStatus.Succesful Then Return xml_report
-                                        If station Is Nothing Then Continue Do
+                                        If station Is Nothing Then skipped = True : Continue Do
                                         ' Stations are keyed by station.Key, so a duplicate key
                                         ' makes Add throw and the whole load returns HasError.
                                         complex.Stations.Add(station, station.Key)
@@ -392,9 +394,10 @@ Partial Module user
                                     Case Else
                                         ' Unknown elements are skipped with their whole subtree.
                                         .Skip()
+                                        skipped = True
                                 End Select
                             End If
-                        Loop Until .Name = "complex"
+                        Loop Until .Name = "complex" Or .EOF
 
                         ' ready
                         Exit While
