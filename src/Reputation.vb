@@ -118,24 +118,31 @@ Public Class Reputation
             ' sign, and a zero value leaves the bar blank.
             If Me.mRelationValue < 0 Then
                 If i < Me.mRelationValue Then
+                    brush.Dispose()
                     brush = New SolidBrush(Me.BackColor)
                 End If
                 If i >= 0 Then
+                    brush.Dispose()
                     brush = New SolidBrush(Me.BackColor)
                 End If
                 If i = 0 Then
+                    brush.Dispose()
                     brush = New SolidBrush(Color.FromArgb(25, Color.Red))
                 End If
             ElseIf Me.mRelationValue = 0 Then
+                brush.Dispose()
                 brush = New SolidBrush(Me.BackColor)
             ElseIf Me.mRelationValue > 0 Then
                 If i > Me.mRelationValue And i > 0 Then
+                    brush.Dispose()
                     brush = New SolidBrush(Me.BackColor)
                 End If
                 If i <= 0 Then
+                    brush.Dispose()
                     brush = New SolidBrush(Me.BackColor)
                 End If
                 If i = 0 Then
+                    brush.Dispose()
                     brush = New SolidBrush(Color.FromArgb(25, Color.Green))
                 End If
             End If
@@ -150,6 +157,7 @@ Public Class Reputation
 
             graphics.FillRectangle(brush, r)
             graphics.DrawRectangle(pen, r)
+            brush.Dispose()
 
         Next
 
@@ -208,7 +216,7 @@ Public Class Reputation
         Me.mTrackEnabled = Not Me.mTrackEnabled
 
         If Me.mTrackEnabled Then
-            Dim locked As Boolean = Me.mFaction.RelationLocked
+            Dim locked As Boolean = Me.mFaction Is Nothing OrElse Me.mFaction.RelationLocked
             If Form_Main.SelectedUniverse.Galaxy.IsStandartGalaxy Then
                 locked = True
             End If
