@@ -110,7 +110,7 @@ Public Class ReserveGroup
 
                 vol_sum += storage.Volume
 
-                If reserve_min = 0 Then
+                If rg_min Is Nothing Then
                     reserve_min = storage.ReserveFactor
                     rg_min = rg
                 End If
