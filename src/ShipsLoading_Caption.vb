@@ -46,7 +46,8 @@ Public Class ShipsLoading_Caption
         '   Initialise le context
         myContext = BufferedGraphicsManager.Current
         '   Alloue le contexte basé sur la destination du graphique
-        myBuffer = myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Dim oTarget As Graphics = sender.CreateGraphics
+        myBuffer = myContext.Allocate(oTarget, sender.DisplayRectangle)
         '   Positionne le canavs
         Dim oGraphics As Graphics = myBuffer.Graphics
 
@@ -121,11 +122,12 @@ Public Class ShipsLoading_Caption
 
         '   ********************************************************************************************************************
         '   Restitue le contexte sur le graphique
-        myBuffer.Render(sender.CreateGraphics)
+        myBuffer.Render(oTarget)
 
         '   ********************************************************************************************************************
         '   Dispose
         myBuffer.Dispose()
+        oTarget.Dispose()
         myContext.Dispose()
         oPen.Dispose()
         oBrushBackground.Dispose()
