@@ -56,13 +56,13 @@ Public Class Form_BuildTable
 
     Private Sub Panel_Table_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel_Table.Paint
         myContext = BufferedGraphicsManager.Current
-        myBuffer = myContext.Allocate(Panel_Table.CreateGraphics(), _
+        myBuffer = myContext.Allocate(e.Graphics, _
               Panel_Table.DisplayRectangle)
         Dim g As Graphics = myBuffer.Graphics
         ' Matches the panel's white background so the copied image has no seams.
         g.Clear(Color.White)
         Call print.Draw_BuildTable(g, 10, 10, Panel_Table.Font, True)
-        myBuffer.Render(Panel_Table.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
     End Sub

@@ -656,7 +656,7 @@ Public Class Form_Building
     Private Sub PanelCaption_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelCaption.Paint
         If Me.station IsNot Nothing Then
             Me.myContext = BufferedGraphicsManager.Current
-            Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+            Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
 
             Dim graph As Graphics = Me.myBuffer.Graphics
             Dim ctrlFont As Font = Me.Font
@@ -778,7 +778,7 @@ Public Class Form_Building
             graph.DrawString(Localize.Text("[99,26]"), ctrlFont, backBrush, rct, format)
 
             'Render caption
-            myBuffer.Render(sender.CreateGraphics)
+            myBuffer.Render(e.Graphics)
             myBuffer.Dispose()
             myContext.Dispose()
             backBrush.Dispose()
@@ -793,7 +793,7 @@ Public Class Form_Building
     Private Sub PanelContent_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelContent.Paint
         If Me.station IsNot Nothing Then
             Me.myContext = BufferedGraphicsManager.Current
-            Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+            Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
 
             Dim graph As Graphics = Me.myBuffer.Graphics
             Dim ctrlFont As Font = Me.Font
@@ -953,7 +953,7 @@ Public Class Form_Building
             graph.DrawRectangle(gripPen, rct)
 
             'Render content
-            myBuffer.Render(sender.CreateGraphics)
+            myBuffer.Render(e.Graphics)
             myBuffer.Dispose()
             myContext.Dispose()
 
@@ -1073,7 +1073,7 @@ Public Class Form_Building
         ' myContext and myBuffer are form fields that every paint handler reassigns and disposes
         ' before it returns. One handler must never rely on another's buffer.
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
 
         Dim graph As Graphics = myBuffer.Graphics
         Dim totalFrontBrush As New SolidBrush(user_interface.GetWareCargoColor(CStr(sender.Tag.WareId)))
@@ -1159,7 +1159,7 @@ Public Class Form_Building
         End If
         graph.DrawString(sText, myFont, totalFrontBrush, sender.ClientRectangle, textFormat)
 
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalBrush.Dispose()
@@ -1258,7 +1258,7 @@ Public Class Form_Building
 
         'Panel rerendering
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim graph As Graphics = Me.myBuffer.Graphics
         If totalSelectedValue > 0 Then
             graph.Clear(Color.DodgerBlue)
@@ -1271,7 +1271,7 @@ Public Class Form_Building
         End If
 
         'Panel rerendering
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalForeBrush.Dispose()
@@ -1309,7 +1309,7 @@ Public Class Form_Building
 
         'Panel rerendering
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim graph As Graphics = Me.myBuffer.Graphics
         graph.Clear(sender.BackColor)
         If totalSelectedCosts = 0 Then
@@ -1322,7 +1322,7 @@ Public Class Form_Building
                 graph.DrawString(Trim$(Format$(price, "### ### ##0.##")), myFont, totalForeBrush, sender.ClientRectangle, textFormat)
             End If
         End If
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalForeBrush.Dispose()
@@ -1359,7 +1359,7 @@ Public Class Form_Building
 
         'Panel rerendering
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim graph As Graphics = Me.myBuffer.Graphics
         graph.Clear(sender.BackColor)
         If totalSelectedCosts = 0 Then
@@ -1372,7 +1372,7 @@ Public Class Form_Building
                 graph.DrawString(Trim$(Format$(price * 1.15, "### ### ##0.##")), myFont, totalForeBrush, sender.ClientRectangle, textFormat)
             End If
         End If
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalForeBrush.Dispose()
@@ -1404,7 +1404,7 @@ Public Class Form_Building
 
         'Panel rerendering
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim graph As Graphics = Me.myBuffer.Graphics
         graph.Clear(sender.BackColor)
         If totalPrice = 0 Then
@@ -1417,7 +1417,7 @@ Public Class Form_Building
                 graph.DrawString(Trim$(Format$(price, "### ### ##0.##")), myFont, totalForeBrush, sender.ClientRectangle, textFormat)
             End If
         End If
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalForeBrush.Dispose()
@@ -1450,7 +1450,7 @@ Public Class Form_Building
 
         'Panel rerendering
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = myContext.Allocate(sender.CreateGraphics(), sender.DisplayRectangle)
+        Me.myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim graph As Graphics = Me.myBuffer.Graphics
         graph.Clear(sender.BackColor)
         If totalPrice = 0 Then
@@ -1463,7 +1463,7 @@ Public Class Form_Building
                 graph.DrawString(Trim$(Format$(price * 1.15, "### ### ##0.##")), myFont, totalForeBrush, sender.ClientRectangle, textFormat)
             End If
         End If
-        myBuffer.Render(sender.CreateGraphics())
+        myBuffer.Render(e.Graphics)
         myBuffer.Dispose()
         myContext.Dispose()
         totalForeBrush.Dispose()

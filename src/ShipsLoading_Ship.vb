@@ -60,7 +60,7 @@ Public Class ShipsLoading_Ship
         ' Draws into an off-screen buffer and renders it once, so the control does not flicker
         ' while cells are drawn one by one.
         myContext = BufferedGraphicsManager.Current
-        myBuffer = myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        myBuffer = myContext.Allocate(e.Graphics, sender.DisplayRectangle)
 
         ' Eigentliche Zeichnung
         'Drawing properties
@@ -140,7 +140,7 @@ Public Class ShipsLoading_Ship
         End If
 
         ' Anzeige zeichnen
-        myBuffer.Render(sender.CreateGraphics)
+        myBuffer.Render(e.Graphics)
 
         myBuffer.Dispose()
         myContext.Dispose()
@@ -207,7 +207,7 @@ Public Class ShipsLoading_Ship
         Dim bFont As New Font(Me.Font, FontStyle.Bold)
 
         '########### Zeichnung der Überschift ###########
-        Me.Controls.Clear()
+        Me.ClearPanels()
         tmpRect = New Rectangle(CInt(left), CInt(top), CInt(iWidth * 2), CInt(cellheight * 2))
         Dim panelShipName As New Panel
         panelShipName.Name = "ship_name"
@@ -368,12 +368,18 @@ Public Class ShipsLoading_Ship
         Me.Refresh()
     End Sub
 
+    Private Sub ClearPanels()
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls(i).Dispose()
+        Next
+    End Sub
+
 
     'Panel Zeichnungen
     Private Sub ShipNamePanel_Paint(sender As Panel, e As PaintEventArgs)
 
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
 
         ' Eigentliche Zeichnung
         Dim grafic As Graphics = Me.myBuffer.Graphics
@@ -395,17 +401,19 @@ Public Class ShipsLoading_Ship
             grafic.FillRectangle(myLinearBrush, sender.ClientRectangle)
         Else
             If sender.BackColor = Color.LightSkyBlue Then
+                myLinearBrush.Dispose()
                 myLinearBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(0, sender.Height), sender.BackColor, Color.DodgerBlue)
                 grafic.FillRectangle(myLinearBrush, sender.ClientRectangle)
             Else
                 grafic.Clear(Color.DodgerBlue)
             End If
+            myWhiteBrush.Dispose()
             myWhiteBrush = New SolidBrush(Color.White)
         End If
         grafic.DrawString(text, Me.Font, myWhiteBrush, CType(tmpCaptionRect, System.Drawing.RectangleF), format)
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objeckte freigeben
         Me.myBuffer.Dispose()
@@ -447,7 +455,7 @@ Public Class ShipsLoading_Ship
         Dim myLinearBrush As New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(0, sender.Height), Color.White, sender.BackColor)
 
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim grafic As Graphics = Me.myBuffer.Graphics
         ' Zero formats to an empty string with "### ### ###", so an unloaded ware shows a blank
         ' white cell. 1234567 shows as "1 234 567"; Trim removes leading spaces left by unfilled
@@ -459,11 +467,12 @@ Public Class ShipsLoading_Ship
             grafic.Clear(Color.White)
         End If
 
+        numberBrush.Dispose()
         numberBrush = New SolidBrush(user_interface.GetWareCargoColor(sender.Tag.WareId))
         grafic.DrawString(Trim(Format(tmpValue, "### ### ###")), numberFont, numberBrush, CType(sender.ClientRectangle, RectangleF), numberFormat)
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objekte freigeben
         Me.myBuffer.Dispose()
@@ -492,7 +501,7 @@ Public Class ShipsLoading_Ship
         numberFormat.LineAlignment = StringAlignment.Center
         Dim numberFont As New Font(Me.Font, FontStyle.Bold)
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim grafic As Graphics = Me.myBuffer.Graphics
         Dim waresVolume As Long = (Me.mShip.WareAmount(caption.WareId) * xr.Wares(caption.WareId).Volume)
         grafic.Clear(SystemColors.Control)
@@ -505,7 +514,7 @@ Public Class ShipsLoading_Ship
         grafic.DrawString(Trim(Format(tmpFreeCargoVolume, "### ### ##0")), numberFont, numberBrush, CType(sender.ClientRectangle, RectangleF), numberFormat)
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objekte freigeben
         Me.myBuffer.Dispose()
@@ -522,7 +531,7 @@ Public Class ShipsLoading_Ship
         numberFormat.LineAlignment = StringAlignment.Center
         Dim numberFont As New Font(Me.Font, FontStyle.Bold)
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim grafic As Graphics = Me.myBuffer.Graphics
 
         'Background fill
@@ -543,7 +552,7 @@ Public Class ShipsLoading_Ship
 
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objekte freigeben
         Me.myBuffer.Dispose()
@@ -560,7 +569,7 @@ Public Class ShipsLoading_Ship
         numberFormat.LineAlignment = StringAlignment.Center
         Dim numberFont As New Font(Me.Font, FontStyle.Bold)
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         Dim grafic As Graphics = Me.myBuffer.Graphics
 
         'Background fill
@@ -580,7 +589,7 @@ Public Class ShipsLoading_Ship
         End If
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objekte freigeben
         Me.myBuffer.Dispose()
@@ -592,7 +601,7 @@ Public Class ShipsLoading_Ship
 
     Private Sub ShipDeletePanel_Paint(sender As Panel, e As PaintEventArgs)
         Me.myContext = BufferedGraphicsManager.Current
-        Me.myBuffer = Me.myContext.Allocate(sender.CreateGraphics, sender.DisplayRectangle)
+        Me.myBuffer = Me.myContext.Allocate(e.Graphics, sender.DisplayRectangle)
         ' Eigentliche Zeichnung
         Dim grafic As Graphics = Me.myBuffer.Graphics
         Dim myBrush As New SolidBrush(sender.ForeColor)
@@ -607,8 +616,10 @@ Public Class ShipsLoading_Ship
         ' The hover state is read from BackColor; with hover, the text turns white on a blue
         ' gradient.
         If sender.BackColor = Color.LightSkyBlue Then
+            myLinearBrush.Dispose()
             myLinearBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(0, sender.Height), sender.BackColor, Color.DodgerBlue)
             grafic.FillRectangle(myLinearBrush, sender.ClientRectangle)
+            myBrush.Dispose()
             myBrush = New SolidBrush(Color.White)
         Else
             grafic.Clear(sender.BackColor)
@@ -616,7 +627,7 @@ Public Class ShipsLoading_Ship
         grafic.DrawString(xr.Localize.Text("[3,44]"), myFont, myBrush, sender.DisplayRectangle, format)
 
         ' Anzeige zeichnen
-        Me.myBuffer.Render(sender.CreateGraphics)
+        Me.myBuffer.Render(e.Graphics)
 
         'Objekte freigeben
         Me.myBuffer.Dispose()
