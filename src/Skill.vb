@@ -17,6 +17,13 @@ Public Class Skill
 
     Private initialized As Boolean = False
 
+    Private boldFont As Font = Nothing
+
+    Private Sub Me_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If Not boldFont Is Nothing Then boldFont.Dispose()
+        boldFont = Nothing
+    End Sub
+
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The height always snaps back to the star image height.
         Me.Height = My.Resources.stars_off.Height
@@ -73,7 +80,8 @@ Public Class Skill
                 End If
             Next
             If mSpecialist.IsSpecializedSkill(mSkill) Then
-                Me.LabelSkill.Font = New Font(Me.Font, FontStyle.Bold)
+                If boldFont Is Nothing Then boldFont = New Font(Me.Font, FontStyle.Bold)
+                Me.LabelSkill.Font = boldFont
                 Me.LabelSkill.Text &= " (" & xr.NPCSkills.Item(mSkill).effect(mSpecialist.Id) & ")"
             Else
                 Me.LabelSkill.Font = Me.Font
