@@ -2,6 +2,7 @@ Public Class StationBuildPage
 
     Private mStation As user_station = Nothing
     Private mNewStagesOnly As Boolean = False
+    Private mHasUpgrades As Boolean = False
 
     ''' <summary>
     ''' Raised for a ware picked in either group.
@@ -133,6 +134,7 @@ found2:
                 user.UpgradesFlags = nUp
             End If
 
+            mHasUpgrades = Not Up Is Nothing
             Dim UpgradesSumPrice As Long = 0
             ' Without upgrades, their sum stays 0, so the totals cover build resources only.
             If Not Up Is Nothing Then
@@ -228,7 +230,7 @@ found2:
         End With
 
         'Update upgrades price
-        Dim UpgBrP As Long = Upgrades.SummaryPrice
+        Dim UpgBrP As Long = If(mHasUpgrades, Upgrades.SummaryPrice, 0)
         With UpgradesPrice
             .Price = UpgBrP
             .Refresh()
