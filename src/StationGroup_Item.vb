@@ -8,6 +8,7 @@ Public Class StationGroup_Item
 	Private mItem As Object = Nothing
 	Private mItemName As String = Nothing
 	Private mStatus As Boolean = False
+	Private mHoverFont As Font = Nothing
 	#End Region
 
 	#Region "Events"
@@ -281,7 +282,8 @@ Public Class StationGroup_Item
 				Dim Specialist As user_specialist = CType(mItem, user_specialist)
 
 				If Not Specialist.Id = "secondaryresource" And Not Specialist.Id = "sunlight" Then
-					LabelItem.Font = New Font(Me.Font, FontStyle.Underline)
+					If mHoverFont Is Nothing Then mHoverFont = New Font(Me.Font, FontStyle.Underline)
+					LabelItem.Font = mHoverFont
 				End If
 			End If
 		End If
@@ -289,6 +291,10 @@ Public Class StationGroup_Item
 
 	Private Sub LabelItem_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelItem.MouseLeave
 		LabelItem.Font = Me.Font										' Original-Schrift nach verlassen des MouseOver wiederherstellen
+		If Not mHoverFont Is Nothing Then
+			mHoverFont.Dispose()
+			mHoverFont = Nothing
+		End If
 	End Sub
 	#End Region
 End Class
