@@ -168,7 +168,11 @@ Public Class StationTree_Specialist
     Private Sub LabelCaption_MouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles LabelCaption.MouseLeave
         ' Resets the caption to the control's dialog font, which removes the underline added on
         ' enter.
+        Dim myOldFont As Font = LabelCaption.Font
         LabelCaption.Font = Me.Font
+        If myOldFont IsNot Me.Font AndAlso myOldFont.Underline Then
+            myOldFont.Dispose()
+        End If
     End Sub
 
 
