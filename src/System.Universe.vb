@@ -57,7 +57,7 @@ Public Class xr_universe_galaxy
                                         End If
                                     Next
                                 End If
-                                If (station.Station.HasFabrics = True) Then
+                                If (turnOnFabrics AndAlso station.Station.HasFabrics = True) Then
                                     For Each seq As user_sequence In station.Station.Sequences
                                         For Each stage As user_stage In seq.Stages
                                             ' Or does not short-circuit, so HasFabric() runs for
