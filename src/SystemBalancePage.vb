@@ -142,7 +142,7 @@ Public Class SystemBalancePage
     Private Sub SetComplexTimes()
         If IsNothing(Me.mComplex) = False Then
             Dim textCycle As String = Me.mCycleText & " (" & user.FormatTime(Me.mComplex.ProductionTime(True)) & ")"
-            Me.TimeSelector.SetTimes(-1, "", Me.mHourText, 0, "", -1)
+            Me.TimeSelector.SetTimes(-1, "", Me.mHourText, Me.mComplex.ProductionTime(True), textCycle, -1)
         End If
     End Sub
 
