@@ -16,7 +16,6 @@ Public Class VSeparator
 
         p1 = Nothing : p2 = Nothing
         p.Dispose()
-        e.Dispose()
     End Sub
 
     ''' <summary>
