@@ -3,6 +3,7 @@
 ''' </summary>
 Public Class WareList
     Private mSelectedItem As WareListItem = Nothing
+    Private mHeadingFont As System.Drawing.Font = Nothing
     Public Event SelectedChanged(ware As xr_ware)
 
     Public Sub New()
@@ -41,11 +42,12 @@ Public Class WareList
 
     Public Property SelectedIndex As Integer
         Get
-            ' Returns the position in Me.Controls; 0 is also returned when nothing is selected.
+            ' Returns the 1-based position from the top row, as taken by the setter; 0 is returned
+            ' when nothing is selected.
             If Not IsNothing(mSelectedItem) Then
                 For index As Integer = 0 To Me.Controls.Count - 1
-                    If CType(Me.Controls(index), WareListItem).Ware.Id = mSelectedItem.Ware.Id Then
-                        Return (index)
+                    If TypeOf (Me.Controls(index)) Is WareListItem AndAlso CType(Me.Controls(index), WareListItem).Ware.Id = mSelectedItem.Ware.Id Then
+                        Return (Me.Controls.Count - index)
                     End If
                 Next
             End If
@@ -58,9 +60,11 @@ Public Class WareList
             ' Controls(0).
             If value > 0 And value <= Me.Controls.Count Then
                 Dim intRealPos As Integer = Me.Controls.Count - value
-                Dim ctlItem As WareListItem = CType(Me.Controls(intRealPos), WareListItem)
-                Ware_Click(ctlItem)
-                Me.ScrollControlIntoView(ctlItem)
+                If TypeOf (Me.Controls(intRealPos)) Is WareListItem Then
+                    Dim ctlItem As WareListItem = CType(Me.Controls(intRealPos), WareListItem)
+                    Ware_Click(ctlItem)
+                    Me.ScrollControlIntoView(ctlItem)
+                End If
             End If
         End Set
     End Property
@@ -120,7 +124,9 @@ Public Class WareList
     Public Sub FillSortedWaresList(wares As Collection)
         DeleteItemControls()
 
-        Dim fntHeading As New System.Drawing.Font(Me.Font, FontStyle.Bold)
+        If Not IsNothing(mHeadingFont) Then mHeadingFont.Dispose()
+        mHeadingFont = New System.Drawing.Font(Me.Font, FontStyle.Bold)
+        Dim fntHeading As System.Drawing.Font = mHeadingFont
         Dim g As Graphics = Me.CreateGraphics
         Dim x As String = New String("0"c, 18)
         Dim sz As SizeF = g.MeasureString(x, fntHeading)
