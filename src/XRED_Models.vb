@@ -142,6 +142,7 @@ Partial Module xr
                 FileClose(1)
 
             Catch ex As Exception
+                FileClose(1)
                 ' Any error in any catalog discards every indexed entry, including those from
                 ' catalogs already read.
                 DLC2IndexedFiles = Nothing
@@ -208,6 +209,7 @@ Partial Module xr
 
                     ' File numbers 1 and 2 are fixed, so no other file may be open under them
                     ' during the copy.
+                    Try
                     FileOpen(1, node.Storage, OpenMode.Binary, OpenAccess.Read, OpenShare.LockWrite)
                     FileOpen(2, node.Path, OpenMode.Binary, OpenAccess.Write, OpenShare.LockReadWrite)
 
@@ -229,6 +231,13 @@ Partial Module xr
 
                     FileClose(2)
                     FileClose(1)
+                    Catch
+                        FileClose(2)
+                        FileClose(1)
+                        TempFiles.Remove("dlc2_" & node.Id)
+                        node.Path = ""
+                        Throw
+                    End Try
 
                     nodes.Add(node.Path, node.Id)
                 End If
