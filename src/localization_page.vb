@@ -33,8 +33,8 @@ Public Class localization_page
 
         ' res is declared outside the loop so it still points at the match after Exit For.
         For Each res In Me.mTextes
-            If res.Id = textId Then
-                Debugger.Break()
+            If String.Equals(res.Id, textId, StringComparison.OrdinalIgnoreCase) Then
+                If Debugger.IsAttached Then Debugger.Break()
                 isfound = True
                 Exit For
             End If
