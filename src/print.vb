@@ -187,7 +187,6 @@ Module print
             cx += Sz.Width
             '       За какой промежуток времени
             Dim tcycle As Integer = 0
-            ' Only Cycle and Hour are handled here; in any other mode tcycle stays 0.
             Select Case user.UsedProductionTime
                 Case user.UsingProductionTime.Cycle
                     Text = Replace(Localize.Text("[6,14]"), "%%1", user.FormatTime(user_interface.UserTime))
@@ -195,14 +194,17 @@ Module print
                 Case user.UsingProductionTime.Hour
                     Text = user.FormatTime(3600)
                     tcycle = 3600
+                Case user.UsingProductionTime.OtherCycle
+                    Text = user.FormatTime(Cplx.ProductionTime(True))
+                    tcycle = Cplx.ProductionTime(True)
             End Select
             Sz = g.MeasureString(Text, fArial10, Page.PrintableArea.Width - cx, sf)
             Rect = New RectangleF With {.X = cx, .Y = cy, .Width = Sz.Width, .Height = Sz.Height}
             Page.DrawString(Text, fArial10, Brushes.Black, Rect, sf)
             cx = 0 : cy += (Sz.Height + 2)
-            ' Other is 0 here. In OtherCycle mode every rate in Print_ResourceGroup comes out as 0
-            ' divided by the cycle time, which is 0.
-            Dim tm As New user.ProductionTimes With {.Cycle = user_interface.UserTime, .Hour = 3600, .Other = 0}
+            ' Other carries the complex production time, which Print_ResourceGroup uses in
+            ' OtherCycle mode.
+            Dim tm As New user.ProductionTimes With {.Cycle = user_interface.UserTime, .Hour = 3600, .Other = Cplx.ProductionTime(True)}
             '   Вывод товаров
             If PrintSettings.Print_ComplexSettings.Wares Then
                 ' The wares table uses tcycle as its period and is sorted by balance before
@@ -983,7 +985,7 @@ Module print
             Print_Total_Item(Localize.Text("[99,18]"), totalBalance * 1.15, g, Page, 0, py)
         End If
         If PrintSettings.Print_StationSettings.Cargo Then
-            If PrintSettings.Print_StationSettings.Products Or PrintSettings.Print_StationSettings.Resources Then py += 10
+            If PrintSettings.Print_StationSettings.BuildResources Or PrintSettings.Print_StationSettings.Upgrades Then py += 10
             Print_Cargo_Caption(g, Page, 0, py)
             ' Only cargo types with a positive total volume get a row.
             If StorageS.Container > 0 Then Print_Cargo_Item("container", StorageS.Container, g, Page, 0, py)
@@ -1014,7 +1016,7 @@ Module print
         Dim sizeDebit As SizeF = g.MeasureString(New String("0", 20), NormalFont, Page.PrintableArea.Width, sfCenter)
         dx = 0
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + sizeWare.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             Page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1132,7 +1134,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             Page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1318,7 +1320,7 @@ Module print
             dx = 0
             sf = New StringFormat With {.Alignment = StringAlignment.Near, .LineAlignment = StringAlignment.Near}
             text = New String("0", 35)
-            Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
+            Sz = g.MeasureString(text, New Font("Arial", 10, FontStyle.Bold), Page.PrintableArea.Width - dx, sf)
             ' Cell.Height here is the previous row's text height; for the first row it is the
             ' header's.
             If dy + Cell.Height > Page.PrintableArea.Height Then
@@ -1384,12 +1386,13 @@ Module print
             Cell_border = New Rectangle() With {.X = dx, .Y = dy, .Width = Sz.Width, .Height = Sz.Height + 2}
             Page.DrawRectangle(Pens.Black, Cell_border, Brushes.White)
             text = Format(Line_Price, "### ### ### ###") & " " & Localize.Text("[99,10]")
+            TextBrush = Brushes.Black
             If Not Line_Used Then
                 TextBrush = Brushes.Gray
                 text = "---"
             End If
             Cell = New Rectangle() With {.X = dx, .Y = dy + 2, .Width = Sz.Width, .Height = Sz.Height}
-            Page.DrawString(text, Font, Brushes.Black, Cell, sf)
+            Page.DrawString(text, Font, TextBrush, Cell, sf)
             dy += Sz.Height + 2
         Next
         If dy + Cell.Height > Page.PrintableArea.Height Then
@@ -1467,9 +1470,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, page.PrintableArea.Width - dx, sf)
         dx = Sz.Width
-        ' Cell is still empty here, so the page breaks only when dy is already past the printable
-        ' height.
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1528,7 +1529,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1584,7 +1585,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1637,7 +1638,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1688,7 +1689,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height + 2 > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
@@ -1739,7 +1740,7 @@ Module print
         text = New String("0", 35)
         Sz = g.MeasureString(text, Font, Page.PrintableArea.Width - dx, sf)
         '   Проверяем, если следующая строка не будет видна целиком, то начинаем новую страницу
-        If dy + Cell.Height + 2 > Page.PrintableArea.Height Then
+        If dy + Sz.Height + 2 > Page.PrintableArea.Height Then
             '   Новая страница
             page = PrintSettings.PageManager.NewPage()
             dy = 0
