@@ -17,6 +17,7 @@ Public Class print_manager
     ''' </summary>
     Default Public ReadOnly Property Page(ByVal Index As Integer) As print_page
         Get
+            If IsNothing(mPages) Then Return Nothing
             For Each _Page As XRB.print_page In mPages
                 If _Page.Index = Index Then Return _Page
             Next
