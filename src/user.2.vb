@@ -429,7 +429,7 @@ Return1:
     Public Sub Complex_SaveAs(ByVal Complex As user_complex)
 
         Dim FilePath As String = Complex.FilePath
-        ' The path is split before the dialog, from the path the complex had until now.
+        ' The path is split before the dialog, for the folder and name it opens with.
         Dim P = InStrRev(FilePath, IO.Path.DirectorySeparatorChar)
         Dim L = Len(FilePath)
         Dim FileName = Right(FilePath, L - P)
@@ -449,6 +449,13 @@ Return1:
             If .ShowDialog() <> DialogResult.OK Then Return
             FilePath = .FileName
         End With
+
+        ' The backup name and folder follow the file chosen in the dialog.
+        P = InStrRev(FilePath, IO.Path.DirectorySeparatorChar)
+        L = Len(FilePath)
+        FileName = Right(FilePath, L - P)
+        FilePath2 = Left(FilePath, P)
+        CopyFileName = FilePath2 & xr.Localize.Text("[1001,10]") & FileName
 
         If System.IO.File.Exists(FilePath) Then
             If System.IO.File.Exists(CopyFileName) Then System.IO.File.Delete(CopyFileName)
@@ -496,12 +503,12 @@ Return1:
 
                         ' Operation stopped
                         Application.DoEvents()
-                        If CancelOperation Then Return OperationStatus.Canceled
+                        If CancelOperation Then writer.Close() : Return OperationStatus.Canceled
 
                         Dim Status As OperationStatus = WriteStation(writer, Station, False, False)
                         ' The first station that does not succeed stops the file and its status is
                         ' returned.
-                        If Status <> OperationStatus.Succesful Then Return Status
+                        If Status <> OperationStatus.Succesful Then writer.Close() : Return Status
 
                     Next Station
                 End If
