@@ -455,7 +455,7 @@ Partial Module user
                 .WriteStartElement("universe")
 
                 .WriteAttributeString("name", universe.ClearName)
-                .WriteAttributeString("npcStations", CStr(universe.Galaxy.NPCStationsCount))
+                If Not universe.Galaxy Is Nothing Then .WriteAttributeString("npcStations", CStr(universe.Galaxy.NPCStationsCount))
                 ' The galaxy section is always written: the reader builds the universe from it.
                 ' Clusters and sectors without NPC stations are left out below, but every zone of a
                 ' written sector is written.
