@@ -14,7 +14,7 @@ Partial Module user
             ofd.Title = Localize.Text("[3,18]")
             ofd.Filter = Replace(Replace(Localize.Text("[1001,3]"), "%%1", "(*.xml)|*.xml|"), "%%2", "(*.*)|*.*")
             ofd.FilterIndex = 1
-            ofd.DefaultExt = "xlm"
+            ofd.DefaultExt = "xml"
             ofd.RestoreDirectory = True
             ofd.InitialDirectory = lastPath
             If ofd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
@@ -171,7 +171,7 @@ Partial Module user
                                         cluster = galaxy.GetClusterByConnection(.GetAttribute("connection"))
                                         ' An unmatched cluster is skipped as a whole, so none of
                                         ' its sectors or zones are read.
-                                        If cluster Is Nothing Then .Skip()
+                                        If cluster Is Nothing Then .ReadSubtree().Close()
                                     Case "sector"
                                         ' The sector, zone and station branches rely on the
                                         ' enclosing cluster, sector and zone having been read
@@ -179,7 +179,7 @@ Partial Module user
                                         ' variables pointing at the right parent.
                                         sector = cluster.GetSectorByConnection(.GetAttribute("connection"))
                                         If sector Is Nothing Then
-                                            .Skip()
+                                            .ReadSubtree().Close()
                                         Else
                                             Dim owner As String = .GetAttribute("owner")
                                             ' A missing owner attribute leaves the existing owner
@@ -193,7 +193,7 @@ Partial Module user
                                     Case "zone"
                                         zone = sector.GetZoneByConnection(.GetAttribute("connection"))
                                         If zone Is Nothing Then
-                                            .Skip()
+                                            .ReadSubtree().Close()
                                         Else
                                             Dim owner As String = .GetAttribute("owner")
                                             If owner Is Nothing Then
@@ -345,7 +345,7 @@ Partial Module user
                                         End If
 
                                     Case Else
-                                        If Not .IsEmptyElement Then .Skip()
+                                        If Not .IsEmptyElement Then .ReadSubtree().Close()
                                 End Select
                             End If
                         Loop Until .Name = "universe"
@@ -471,6 +471,8 @@ Partial Module user
                                                                 If Not status = OperationStatus.Succesful Then
                                                                     Return status
                                                                 End If
+                                                            Else
+                                                                .Read()
                                                             End If
                                                         Case "component"
                                                             ' Only a galaxy component whose macro matches the
@@ -493,6 +495,8 @@ Partial Module user
                                                                 Else
                                                                     .Skip()
                                                                 End If
+                                                            Else
+                                                                .Skip()
                                                             End If
                                                         Case Else
                                                             .Skip()
@@ -549,6 +553,7 @@ Partial Module user
                                 End If
                                 If (faction Is Nothing) AndAlso Not .IsEmptyElement Then
                                     .Skip()
+                                    Continue Do
                                 ElseIf Not .IsEmptyElement Then
                                     .Read()
                                     Do
