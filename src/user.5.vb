@@ -101,7 +101,7 @@ Partial Module user
                                         sector = cluster.GetSectorById(macro)
                                         If (IsNothing(sector) = False) And (logging = True) Then
                                         End If
-                                        If .IsEmptyElement = False Then .Read() Else .Skip()
+                                        If sector Is Nothing Then .Skip() Else If .IsEmptyElement = False Then .Read() Else .Skip()
                                     Case "zone"
                                         If (IsNothing(zone) = False) And (logging = True) Then
                                         End If
@@ -204,9 +204,8 @@ Partial Module user
                                                     Next
                                                 End If
                                             Else
-                                                If .IsEmptyElement = False Then
-                                                    .Skip() 'skip empty elements
-                                                End If
+                                                .Skip() 'skip the station
+                                                Exit Select
                                             End If
                                         End If
                                         ' The owner is lowercased, because only "player" selects
@@ -340,6 +339,7 @@ Partial Module user
                                                                     Return status
                                                                 Else
                                                                     reference.Position = buildcon.Position
+                                                                    buildcon.Station = reference
                                                                     reference.Exists = True
                                                                     complex.Stations.Add(reference, reference.Key)
                                                                     reference.Complex = complex
@@ -422,6 +422,7 @@ Partial Module user
                                                                                                         Station.HasChanged = False
                                                                                                     End If
                                                                                             End Select
+                                                                                            reference.Buildcon = buildcon
                                                                                             reference.Position = buildcon.Position
                                                                                             'add the new station with the incoorporated reference
                                                                                             buildcon.Station = reference
@@ -434,12 +435,9 @@ Partial Module user
                                                                                         End If
                                                                                     Else
                                                                                         reference = Nothing
-                                                                                        If .IsEmptyElement = False Then
-                                                                                            .Skip() 'skip the station
-                                                                                            ' Stops looking at further anchors once this station
-                                                                                            ' has been skipped.
-                                                                                            Exit For
-                                                                                        End If
+                                                                                        ' The station was already read, so it is dropped and
+                                                                                        ' no further anchors are looked at.
+                                                                                        Exit For
                                                                                     End If
                                                                                 Else
                                                                                     buildcon.Station = reference
@@ -486,6 +484,14 @@ Partial Module user
                                                                             End If
                                                                         End If
                                                                     Next
+                                                                    If IsNothing(reference) = False Then
+                                                                        complex.Stations.Add(reference, reference.Key)
+                                                                        reference.Complex = complex
+                                                                        reference.Exists = True
+                                                                        reference.Initialize()
+                                                                        reference.HasChanged = True
+                                                                        reference = Nothing
+                                                                    End If
                                                                 Else
                                                                     ' Without a matching anchor, the station joins the
                                                                     ' complex with no buildcon or position, and is
@@ -549,7 +555,9 @@ Partial Module user
                                                             ' "buildconnpc". Such stations are attached to the
                                                             ' NPC buildcon and are not added to
                                                             ' zone.NPC_Stations.
-                                                            If InStr(connection, "buildconnpc") <> Nothing Then
+                                                            If IsNothing(npc_Station) Then
+                                                                .Skip() 'skip the station
+                                                            ElseIf InStr(connection, "buildconnpc") <> Nothing Then
                                                                 Dim connection_buildconnpc As xr_universe_buildcon = zone.BuildconsNPC(connection)
                                                                 connection_buildconnpc.NPC_Station = npc_Station
                                                                 If IsNothing(npc_Station.Station) = False Then
