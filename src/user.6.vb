@@ -644,12 +644,14 @@ Partial Module user
 
                                     Dim sequence As String = ""
                                     Dim stage As Integer = 0
+                                    If fabric IsNot Nothing Then
                                     xrStation.SearchConnection(fabric.Connection, sequence, stage)
                                     ' The stage that holds a producing module is marked used even
                                     ' when the snapshot did not list it. Unlike
                                     ' TurnOnStationStages, this does not turn on lower stages and
                                     ' does not reinitialise the station.
                                     If station.Sequence(sequence).Stages.Item(stage).Used = False Then station.Sequence(sequence).Stages.Item(stage).Used = True
+                                    End If
 
                                     ' set the hull
                                     If hull IsNot Nothing AndAlso Not IsNothing(fabric) Then
