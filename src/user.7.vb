@@ -287,11 +287,12 @@ ship_component_end:
                                                 Case "connection"
                                                     Dim cid As String = .GetAttribute("connection")
                                                     Dim cstackid As String = .GetAttribute("id")
-                                                    ' Ship must not be Nothing on this path. The
-                                                    ' resulting exception is caught below and reported
-                                                    ' as HasError.
-                                                    If ship.Buildanchors Is Nothing Then ship.Buildanchors = New Collection
-                                                    ship.Buildanchors.Add(New user_buildanchor With {.Id = cstackid})
+                                                    ' Ship may be Nothing on this path, in which case
+                                                    ' no anchor is stored.
+                                                    If Not ship Is Nothing Then
+                                                        If ship.Buildanchors Is Nothing Then ship.Buildanchors = New Collection
+                                                        ship.Buildanchors.Add(New user_buildanchor With {.Id = cstackid})
+                                                    End If
                                                     If .IsEmptyElement Then GoTo ship_buildmodule_connection_next_element
                                                     .Skip()
                                                     Continue Do
