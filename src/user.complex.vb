@@ -579,11 +579,11 @@ Private Sub Calculate_Productions(Optional ByVal OnlyProducingFabrics As Boolean
     Next
 
     If tmpProductions IsNot Nothing Then
-        ' The list is re-sorted by localized ware name. Two products with the same localized name
-        ' make SortedList.Add throw. The ware Id stays the Collection key.
+        ' The list is re-sorted by localized ware name, then ware id, so two products of one
+        ' name both stay. The ware Id stays the Collection key.
         Dim tmpProductionList As New SortedList(Of String, user_product)
         For Each tmpProduct In tmpProductions
-            tmpProductionList.Add(xr.Get_Lang(tmpProduct.Ware.Name), tmpProduct)
+            tmpProductionList.Add(xr.Get_Lang(tmpProduct.Ware.Name) & vbTab & tmpProduct.Ware.Id, tmpProduct)
         Next
         tmpProductions = New Collection
         For Each currPair As KeyValuePair(Of String, user_product) In tmpProductionList
@@ -598,7 +598,10 @@ Private Sub Calculate_Productions(Optional ByVal OnlyProducingFabrics As Boolean
 End Sub
 
 Private Sub Calculate_Resources(Optional ByVal OnlyProducingFabrics As Boolean = True)
-    If mStations Is Nothing Or Productions(OnlyProducingFabrics) Is Nothing Then Exit Sub
+    If mStations Is Nothing Or Productions(OnlyProducingFabrics) Is Nothing Then
+        If OnlyProducingFabrics Then mResources = Nothing Else mResourcesALL = Nothing
+        Exit Sub
+    End If
     Dim currResource As user_product = Nothing
     Dim ResourceFound As Boolean = False
     Dim tmpResources As Collection = Nothing
@@ -703,11 +706,10 @@ Private Sub Calculate_Resources(Optional ByVal OnlyProducingFabrics As Boolean =
     Next
 
     If tmpResources IsNot Nothing Then
-        ' This uses the same sorting as for products, with the same rule that localized names must
-        ' differ.
+        ' This uses the same sorting as for products.
         Dim tmpResourcesList As New SortedList(Of String, user_product)
         For Each currResource In tmpResources
-            tmpResourcesList.Add(xr.Get_Lang(currResource.Ware.Name), currResource)
+            tmpResourcesList.Add(xr.Get_Lang(currResource.Ware.Name) & vbTab & currResource.Ware.Id, currResource)
         Next
         tmpResources = New Collection
         For Each currPair As KeyValuePair(Of String, user_product) In tmpResourcesList
