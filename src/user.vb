@@ -420,11 +420,11 @@ NextStep2:
 
                     Resources.Add(Product, Required.Ware)
                 Else
-                    ' If product is based on one hour production
-                    If ComponentProduct.Time = 3600 Then
+                    ' If product is based on the same production time as the stored resource
+                    If ComponentProduct.Time = Product.Time Then
                         Product.Amount += RequiredAmount
                     Else
-                        Product.Amount += RequiredAmount * (3600 / ComponentProduct.Time)
+                        Product.Amount += RequiredAmount * (Product.Time / ComponentProduct.Time)
                     End If
                 End If
             Next
@@ -433,9 +433,8 @@ NextStep2:
         If Not IsNothing(Resources) Then
             Dim ToSortList As New SortedList(Of String, user_product)
             For Each Resource In Resources
-                ' Localized names must differ here, because SortedList.Add throws on a duplicate
-                ' key.
-                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name), Resource)
+                ' The ware id after the localized name keeps two wares of one name apart.
+                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name) & vbTab & Resource.Ware.Id, Resource)
             Next
             Resources = New Collection
             For Each Sorted As KeyValuePair(Of String, user_product) In ToSortList
@@ -477,7 +476,7 @@ NextStep2:
         If Not IsNothing(Resources) Then
             Dim ToSortList As New SortedList(Of String, user_resource)
             For Each Resource In Resources
-                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name), Resource)
+                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name) & vbTab & Resource.Ware.Id, Resource)
             Next
             Resources = New Collection
             For Each Sorted As KeyValuePair(Of String, user_resource) In ToSortList
@@ -534,7 +533,7 @@ NextStep:
         If Not IsNothing(Resources) Then
             Dim ToSortList As New SortedList(Of String, user_resource)
             For Each Resource In Resources
-                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name), Resource)
+                ToSortList.Add(xr.Get_Lang(Resource.Ware.Name) & vbTab & Resource.Ware.Id, Resource)
             Next
             Resources = New Collection
             For Each Sorted As KeyValuePair(Of String, user_resource) In ToSortList
