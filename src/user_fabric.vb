@@ -13,7 +13,7 @@ Public Class user_fabric
     ''' </summary>
     Public Shadows Function Clone() As user_fabric
 
-        If Hull <> Me.Component.Hull Then
+        If Component IsNot Nothing AndAlso Hull <> Me.Component.Hull AndAlso Debugger.IsAttached Then
             Debugger.Break()
         End If
 
