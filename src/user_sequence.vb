@@ -53,8 +53,8 @@ Public Class user_sequence
             Dim st As user_stage = Nothing
 
             If Not mStages Is Nothing Then
-                For Each st In mStages
-                    If st.Index = Index Then Exit For
+                For Each s As user_stage In mStages
+                    If s.Index = Index Then st = s : Exit For
                 Next
             End If
 
@@ -215,7 +215,7 @@ Public Class user_sequence
             Dim sorted_tmp As New SortedList(Of String, user_resource)
 
             For Each resource In buidres
-                sorted_tmp.Add(xr.Get_Lang(resource.Ware.Name), resource)
+                sorted_tmp.Add(xr.Get_Lang(resource.Ware.Name) & vbTab & resource.Ware.Id, resource)
             Next
 
             buidres = New Collection
@@ -275,7 +275,7 @@ Public Class user_sequence
             Dim sorted_tmp As New SortedList(Of String, user_resource)
 
             For Each resource In ups
-                sorted_tmp.Add(xr.Get_Lang(resource.Ware.Name), resource)
+                sorted_tmp.Add(xr.Get_Lang(resource.Ware.Name) & vbTab & resource.Ware.Id, resource)
             Next
 
             ups = New Collection
@@ -849,7 +849,13 @@ Public Class user_sequence
                 Dim sorted_tmp As New SortedList(Of String, user_product)
 
                 For Each res In result
-                    sorted_tmp.Add(xr.Get_Lang(res.Ware.Name), res)
+                    Dim key As String = xr.Get_Lang(res.Ware.Name)
+                    Dim postfix As Integer = 1
+                    While sorted_tmp.ContainsKey(key)
+                        key = xr.Get_Lang(res.Ware.Name) & "_" & postfix
+                        postfix += 1
+                    End While
+                    sorted_tmp.Add(key, res)
                 Next
 
                 result = New Collection
