@@ -352,11 +352,13 @@ Public Class user_stage
         Next
 
         If (Sorted = True) And (xrList IsNot Nothing) Then
+            Dim iIndex As Integer = 0
             Dim xrSorted As New SortedList(Of String, user_resource)
             For Each xrResource In xrList
-                ' The sort key is the localized ware name, so two wares with the same displayed
-                ' name cannot both be sorted.
-                xrSorted.Add(xr.Get_Lang(xrResource.Ware.Name), xrResource)
+                ' The sort key is the localized ware name with an index suffix, so two wares
+                ' with the same displayed name can both be sorted.
+                xrSorted.Add(xr.Get_Lang(xrResource.Ware.Name) & "_" & iIndex, xrResource)
+                iIndex += 1
             Next
 
             xrList = New Collection
@@ -409,9 +411,11 @@ Public Class user_stage
         Next
 
         If (Sorted = True) And (xrList IsNot Nothing) Then
+            Dim iIndex As Integer = 0
             Dim xrSorted As New SortedList(Of String, user_resource)
             For Each xrResource In xrList
-                xrSorted.Add(xr.Get_Lang(xrResource.Ware.Name), xrResource)
+                xrSorted.Add(xr.Get_Lang(xrResource.Ware.Name) & "_" & iIndex, xrResource)
+                iIndex += 1
             Next
 
             xrList = New Collection
@@ -464,8 +468,7 @@ Public Class user_stage
             Dim xrSorted As New SortedList(Of String, user_component)
             For Each xrSingle In xrList
                 ' The index suffix keeps the sort keys unique when two components share a
-                ' localized name. BuildResources and Upgrades sort by name alone, so a duplicate
-                ' name there makes SortedList.Add throw.
+                ' localized name. BuildResources and Upgrades use the same suffix.
                 xrSorted.Add(xr.Get_Lang(xrSingle.Component.Name) & "_" & iIndex, xrSingle)
                 iIndex += 1
             Next
