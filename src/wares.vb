@@ -325,10 +325,10 @@ Public Class xr_ware
                                             If res2.Ware = Me.mId Then
                                                 ' A ware that uses this one in several productions,
                                                 ' or in both lists, is added once. The check is on
-                                                ' the value because the key is the translated name,
-                                                ' not the id.
+                                                ' the value because the key is the translated name
+                                                ' followed by the id, not the id alone.
                                                 If wl.ContainsValue(ware.Id) = False Then
-                                                    wl.Add(xr.Get_Lang(xr.Wares(ware.Id).Name), ware.Id)
+                                                    wl.Add(xr.Get_Lang(xr.Wares(ware.Id).Name) & vbTab & ware.Id, ware.Id)
                                                 End If
                                             End If
                                         Next
@@ -338,7 +338,7 @@ Public Class xr_ware
                                         For Each res2 As xr_ware_resource In Production.Secondary
                                             If res2.Ware = Me.mId Then
                                                 If wl.ContainsValue(ware.Id) = False Then
-                                                    wl.Add(xr.Get_Lang(xr.Wares(ware.Id).Name), ware.Id)
+                                                    wl.Add(xr.Get_Lang(xr.Wares(ware.Id).Name) & vbTab & ware.Id, ware.Id)
                                                 End If
                                             End If
                                         Next
