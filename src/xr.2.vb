@@ -480,6 +480,7 @@ Partial Module xr
                     End While
                     FileClose(1)
                 Catch ex As Exception
+                    FileClose(1)
                     ' Any failure drops the whole index, so callers must treat Nothing as having
                     ' no index.
                     IndexedFiles = Nothing
@@ -540,6 +541,7 @@ Partial Module xr
                     TempFiles.Add(SelectedFile, SelectedFile.Id)
                     SelectedFile.Path = Destination & "\" & SelectedFile.Name
                     If IO.File.Exists(SelectedFile.Path) Then IO.File.Delete(SelectedFile.Path)
+                    Try
                     FileOpen(1, SelectedFile.Storage, OpenMode.Binary, OpenAccess.Read, OpenShare.LockWrite)
                     FileOpen(2, SelectedFile.Path, OpenMode.Binary, OpenAccess.Write, OpenShare.LockReadWrite)
                     FileContentSize = SelectedFile.Offset
@@ -553,8 +555,10 @@ Partial Module xr
                         If FileContentSize > SelectedFile.Offset + SelectedFile.Size Then StringBuffer = Mid(StringBuffer, 1, CInt(Len(StringBuffer) - (FileContentSize - (SelectedFile.Offset + SelectedFile.Size))))
                         FilePut(2, StringBuffer)
                     End While
+                    Finally
                     FileClose(2)
                     FileClose(1)
+                    End Try
                     NewFilesId.Add(SelectedFile.Path, SelectedFile.Id)
                 End If
             End If
@@ -600,6 +604,7 @@ Partial Module xr
                 xml.Read()
             Catch e As XmlException
                 MsgBox(Localize.Text("[1001,301]: ") & vbLf & e.Message, MsgBoxStyle.Critical)
+                xml.Close()
                 Lang = Nothing
                 Return False
             End Try
