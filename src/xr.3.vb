@@ -52,7 +52,7 @@ Partial Module xr
                 i = InStr(Arg, "}")
                 Dim ii As Integer = InStr(Arg, "{")
 
-                Result = Result + " " + Get_Lang(Mid(Arg, ii, i))
+                Result = Result + " " + Get_Lang(Mid(Arg, ii, i - ii + 1))
                 Arg = Mid(Arg, i + 1, Len(Arg))
             Loop
             Arg = Trim(Result)
@@ -130,6 +130,7 @@ Partial Module xr
 
         If Wares Is Nothing Then Wares = New Collection
 
+        Try
         Do While Not Reader.EOF
 
             Try
@@ -301,6 +302,9 @@ Partial Module xr
             End If
 
         Loop
+        Finally
+            Reader.Close()
+        End Try
 
         If Not IsNothing(Reader) Then Reader.Close()
 
@@ -491,6 +495,7 @@ Partial Module xr
             Catch ex As XmlException
                 MsgBox(Localize.Text("[1001,301]: ") + vbLf + ex.Message, MsgBoxStyle.Critical)
                 Macros = Nothing
+                Reader.Close()
                 Return Nothing
             End Try
 
@@ -568,6 +573,8 @@ Partial Module xr
             Reader = New XmlTextReader(Path)
             Reader.WhitespaceHandling = WhitespaceHandling.None
 
+            Try
+
             Do While Not Reader.EOF
 
                 Try
@@ -613,6 +620,9 @@ Partial Module xr
                 End If
 
             Loop
+            Finally
+                Reader.Close()
+            End Try
 
             If Not IsNothing(Reader) Then Reader.Close()
 
