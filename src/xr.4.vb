@@ -214,6 +214,7 @@ Partial Module xr
                                                                                                                         If component Is Nothing Then
                                                                                                                             componentID = .GetAttribute("ref")
                                                                                                                             If componentID Is Nothing Then Exit Select
+                                                                                                                            If stageItem(ref) IsNot Nothing Then stageItem.Components.Remove(ref)
                                                                                                                             stageItem.Components.Add(New xr_component With {.Id = componentID, .Connection = ref, .Primary = Primary}, ref)
                                                                                                                             component = stageItem(ref)
 
@@ -427,6 +428,7 @@ Partial Module xr
 
         Dim buildStages As New Collection
 
+        Try
         With reader
             Do While .EOF = False
                 Try
@@ -435,7 +437,7 @@ Partial Module xr
                     ' during this search; later ones propagate to the caller.
                     Do
                         .Read()
-                    Loop Until .Name = "macro"
+                    Loop Until .Name = "macro" Or .EOF
 
                     componentItem.ComponentClass = .GetAttribute("class")
                 Catch ex As XmlException
@@ -448,7 +450,8 @@ Partial Module xr
 
                 Do
                     .Read()
-                Loop Until .Name = "properties"
+                Loop Until .Name = "properties" Or .EOF
+                If .EOF = True Then Exit Do
 
                 ' Unlike the station reader, this loop reads before testing and never skips. It
                 ' visits every descendant of properties, so the elements named below are matched
@@ -486,23 +489,27 @@ Partial Module xr
                                 buildMethod = .GetAttribute("method")
 
                             Case "builder"
-                                If .IsStartElement = True Then
+                                If .IsEmptyElement = False Then
                                     Do
                                         .Read()
                                         If .IsStartElement And .Name = "macro" Then
                                             stationWaresMode = True
                                             wareItem = Get_WaresByRef(.GetAttribute("ref"))
                                             ' buildMethod comes from a build element earlier in
-                                            ' properties. If none came first it is still blank
-                                            ' here, because the default is only applied in the
-                                            ' queue and wares branches.
-                                            buildProductionItem = wareItem(buildMethod)
-                                            ' Id and Name are set from the ware so the production
-                                            ' is listed and keyed under the ware. Collection.Add
-                                            ' throws if that Id is already present.
-                                            buildProductionItem.Id = wareItem.Id
-                                            buildProductionItem.Name = wareItem.Name
-                                            componentItem.Productions.Add(buildProductionItem, buildProductionItem.Id)
+                                            ' properties. If none came first, the default
+                                            ' production method is used, as in the queue and
+                                            ' wares branches.
+                                            If buildMethod = "" Then buildMethod = "default"
+                                            buildProductionItem = Nothing
+                                            If wareItem IsNot Nothing Then buildProductionItem = wareItem(buildMethod)
+                                            If buildProductionItem IsNot Nothing Then
+                                                ' Id and Name are set from the ware so the production
+                                                ' is listed and keyed under the ware. Collection.Add
+                                                ' throws if that Id is already present.
+                                                buildProductionItem.Id = wareItem.Id
+                                                buildProductionItem.Name = wareItem.Name
+                                                componentItem.Productions.Add(buildProductionItem, buildProductionItem.Id)
+                                            End If
 
                                         End If
                                     Loop Until .Name = "builder"
@@ -633,6 +640,7 @@ Partial Module xr
                 ' sibling. Anything other than connections means the file lists no parts.
                 .Read()
                 If .Name <> "connections" Then Exit Do
+                If .IsEmptyElement = True Then Exit Do
                 Do
                     .Read()
                     If .IsStartElement = True Then
@@ -673,6 +681,9 @@ Partial Module xr
             If IsNothing(reader) = False Then reader.Close()
             Return True
         End With
+        Finally
+            reader.Close()
+        End Try
     End Function
 
     ''' <summary>
