@@ -210,9 +210,10 @@ Partial Module xr
 				Try
 					Do
 						.Read()
-					Loop Until .Name = "macro"
+					Loop Until .Name = "macro" Or .EOF
 				Catch ex As XmlException
 					MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
+					reader.Close()
 					Return False
 				End Try
 				If .IsStartElement Then
@@ -393,7 +394,12 @@ Partial Module xr
                                                                                             End If
                                                                                         End If
                                                                                     Else
-                                                                                        If Not .IsEmptyElement Then .Skip()
+                                                                                        If Not .IsEmptyElement Then
+                                                                                            Dim connDepth As Integer = .Depth
+                                                                                            Do
+                                                                                                .Read()
+                                                                                            Loop Until .Depth = connDepth
+                                                                                        End If
                                                                                     End If
                                                                                 Case Else
                                                                                     If Not .IsEmptyElement Then .Skip()
@@ -418,12 +424,16 @@ Partial Module xr
                         ' Reading stops after the closing macros tag, and the rest of the file is
                         ' ignored.
                         Exit Do 'Stop process
+                    Else
+                        Exit Do
                     End If
                 End With
             Catch msg As Exception
+                reader.Close()
                 Return False
             End Try
         Loop
+        reader.Close()
         Return True
     End Function
 	Private Function Read_Factions(filePath As String) As Boolean
