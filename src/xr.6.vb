@@ -399,6 +399,7 @@ Partial Module xr
         textReader = New XmlTextReader(FilePath)
         textReader.WhitespaceHandling = WhitespaceHandling.None
 
+        Try
         ' The Read sits at the top of the loop, so every pass handles exactly one node, including
         ' end tags.
         While (textReader.EOF = False)
@@ -431,7 +432,7 @@ Partial Module xr
                                 ' cluster the galaxy does not list leaves cluster as Nothing, so
                                 ' its component and connections are ignored until the next cluster
                                 ' macro.
-                                cluster = galaxy.GetClusterById(name_)
+                                cluster = If(IsNothing(galaxy), Nothing, galaxy.GetClusterById(name_))
                                 If IsNothing(cluster) Then
                                     Continue While
                                 End If
@@ -623,8 +624,6 @@ Partial Module xr
                                                                     .X = Val(textReader.GetAttribute("x"))
                                                                     .Y = Val(textReader.GetAttribute("y"))
                                                                     .Z = Val(textReader.GetAttribute("z"))
-
-                                                                    If .X = 0 And .Y = 0 And .Z = 0 Then Stop
                                                                 End With
                                                             Case "region"
                                                                 region_.Name = .GetAttribute("ref")
@@ -638,6 +637,9 @@ Partial Module xr
                             Loop Until .Name = "connections"
 
                         Case "properties"
+                            If IsNothing(cluster) Then
+                                Continue While
+                            End If
                             Do
                                 .Read()
                                 If .IsStartElement Then
@@ -671,7 +673,9 @@ Partial Module xr
 
         End While
 
-        textReader.Close()
+        Finally
+            textReader.Close()
+        End Try
 
         Return True
     End Function
