@@ -33,6 +33,7 @@ Partial Module xr
         objXML.WhitespaceHandling = WhitespaceHandling.None
 
 
+        Try
         Do While Not objXML.EOF
             Try
                 objXML.Read()
@@ -497,6 +498,7 @@ Partial Module xr
 
                                                                                     ' A station with no build element gets a new station
                                                                                     ' with every stage of every sequence marked as used.
+                                                                                    If npcstation Is Nothing Then Continue Do
                                                                                     If npcstation.Station Is Nothing Then
                                                                                         npcstation.Station = user.Station_New(npcstation.Id)
                                                                                         ' The zone is set only when the new station has none
@@ -564,7 +566,10 @@ Partial Module xr
                                                                                     ' The initializer adds fn as both item and key.
                                                                                     ' Collection indexes start at 1, so (1) takes the
                                                                                     ' first returned entry.
-                                                                                    Dim secr_ship As xr_universe_secret_ship = Read_Secret_Ship(Get_IndexedFiles(New Collection From {{fn, fn}}, FilesDestination)(1))
+                                                                                    Dim col1 As Collection = Get_IndexedFiles(New Collection From {{fn, fn}}, FilesDestination)
+                                                                                    If IsNothing(col1) Then Continue Do
+                                                                                    Dim secr_ship As xr_universe_secret_ship = Read_Secret_Ship(col1(1))
+                                                                                    If IsNothing(secr_ship) Then Continue Do
                                                                                     secr_ship.Position = pos
 
                                                                                     Do
@@ -621,7 +626,10 @@ Partial Module xr
                                                                                     objXML.Read()
 
                                                                                     Dim fn As String = objXML.GetAttribute("ref")
-                                                                                    Dim drops As xr_universe_drops = Read_Drops(Get_IndexedFiles(New Collection From {{fn, fn}}, FilesDestination)(1))
+                                                                                    Dim col1 As Collection = Get_IndexedFiles(New Collection From {{fn, fn}}, FilesDestination)
+                                                                                    If IsNothing(col1) Then Continue Do
+                                                                                    Dim drops As xr_universe_drops = Read_Drops(col1(1))
+                                                                                    If IsNothing(drops) Then Continue Do
                                                                                     drops.Position = pos
 
                                                                                     z.Connections.Add(drops)
@@ -695,9 +703,9 @@ Partial Module xr
                                                                                         Next
                                                                                     End If
                                                                                 Case "area"
-                                                                                    ' The dot is turned into a comma before conversion;
-                                                                                    ' for example, "0.35" becomes "0,35".
-                                                                                    z.Sunlight = Replace(objXML.GetAttribute("sunlight"), ".", ",")
+                                                                                    ' Val reads the dot as the decimal separator;
+                                                                                    ' for example, "0.35" gives 0.35.
+                                                                                    z.Sunlight = Val(objXML.GetAttribute("sunlight"))
                                                                                     ' A zero value falls back to the sector's sunlight,
                                                                                     ' and then to the cluster's.
                                                                                     If z.Sunlight = 0 Then
@@ -705,7 +713,6 @@ Partial Module xr
 
 
                                                                                         If z.Sunlight = 0 Then
-                                                                                            Stop
                                                                                             z.Sunlight = z.Sector.Cluster.Sunlight
                                                                                         End If
 
@@ -738,8 +745,13 @@ Partial Module xr
             End If
 
         Loop
-
-        objXML.Close()
+        Catch ex As XmlException
+            MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
+            StandartGalaxy = Nothing
+            Return False
+        Finally
+            objXML.Close()
+        End Try
 
         Return True
     End Function
