@@ -42,6 +42,7 @@ Partial Module xr
                 'Reset to stay save
                 StandartGalaxy = Nothing
 
+                Reader.Close()
                 Return False
             End Try
 
@@ -241,6 +242,10 @@ Partial Module xr
         If Not Read_DLC1_IndexedFiles(FilesLocation) Then Return False
         ' Each pair is item and key, both the file Id, so iterating the collection yields the Ids.
         Dim IndexedFiles As Collection = Get_DLC1_IndexedFiles(New Collection From {{Ship_Id, Ship_Id}, {Builder_Id, Builder_Id}, {Factions_Id, Factions_Id}, {Galaxy_Id, Galaxy_Id}, {DLC1Clusters_Id, DLC1Clusters_Id}, {DLC1Sectors_Id, DLC1Sectors_Id}, {DLC1Zones_Id, DLC1Zones_Id}, {DLC1SecHighways_Id, DLC1SecHighways_Id}, {DLC1ZoneHighways_Id, DLC1ZoneHighways_Id}, {Region_Definitions_Id, Region_Definitions_Id}}, FilesDestination)
+        If IndexedFiles Is Nothing Then Return False
+        For Each RequiredId As String In New String() {Ship_Id, Builder_Id, Factions_Id, Galaxy_Id, DLC1Clusters_Id, DLC1Sectors_Id, DLC1Zones_Id, DLC1SecHighways_Id, DLC1ZoneHighways_Id, Region_Definitions_Id}
+            If Not IndexedFiles.Contains(RequiredId) Then Return False
+        Next
 
         'Read Ships
         If Not Read_Ships(IndexedFiles(Ship_Id)) Then Return False
@@ -425,6 +430,7 @@ Partial Module xr
                 FileClose(1)
             Catch ex As Exception
                 ' A failure in any catalog discards the entries of all catalogs.
+                FileClose(1)
                 DLC1IndexedFiles = Nothing
                 Return False
             End Try
@@ -490,6 +496,7 @@ Partial Module xr
                 If File.Exists(tmpFile.Path) Then File.Delete(tmpFile.Path)
 
                 'Open Stream
+                Try
                 FileOpen(1, tmpFile.Storage, OpenMode.Binary, OpenAccess.Read, OpenShare.LockWrite)
                 FileOpen(2, tmpFile.Path, OpenMode.Binary, OpenAccess.Write, OpenShare.LockReadWrite)
 
@@ -513,8 +520,10 @@ Partial Module xr
                 End While
 
                 'Close Stream
+                Finally
                 FileClose(2)
                 FileClose(1)
+                End Try
 
                 'Add File to Collection
                 Files.Add(tmpFile.Path, tmpFile.Id)
