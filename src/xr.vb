@@ -409,6 +409,8 @@ Partial Module xr
                                                                             ' element, so no extra Read is needed here.
                                                                             Dim tempStr3 As String = .ReadElementString()
                                                                             Localize.Add(tempStr, tempStr2, tempStr3)
+                                                                        Else
+                                                                            .Skip()
                                                                         End If
                                                                     Case Else
                                                                         If Not .IsEmptyElement Then
@@ -448,6 +450,7 @@ Partial Module xr
                 ' On malformed XML the whole language table is discarded and the caller gets
                 ' False.
                 Localize = Nothing
+                myXr.Close()
                 Return False
             End Try
         Loop
