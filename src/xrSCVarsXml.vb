@@ -35,6 +35,7 @@ Partial Module xr
                 Catch ex As System.Xml.XmlException
                     MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
                     xr.StandartGalaxy = Nothing
+                    Strim.Close()
                     Return False
                 End Try
 
@@ -142,6 +143,7 @@ Partial Module xr
         If Galaxy.Clusters Is Nothing Or xr.Regions Is Nothing Then Exit Sub
         For Each Cluster In Galaxy.Clusters
             For Each GalaxyRegion As xr_universe_region In Cluster.Regions
+                If Not xr.Regions.Contains(GalaxyRegion.Name) Then Continue For
                 Region = xr.Regions(GalaxyRegion.Name)
                 If Region Is Nothing Then Continue For
                 With GalaxyRegion
@@ -371,6 +373,7 @@ Partial Module xr
                     Strim.Read()
                 Catch ex As System.Xml.XmlException
                     MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
+                    Strim.Close()
                     Return Nothing
                 End Try
 
@@ -407,7 +410,7 @@ Partial Module xr
                                     End If
                                     NPC_Stations.Add(Build, Build.Id)
                                 Else
-                                    Stop
+                                    Continue Do
                                 End If
                             Case "properties"
                                 ' Name and description come from the node right after properties,
@@ -472,6 +475,7 @@ Partial Module xr
                 Catch ex As System.Xml.XmlException
                     MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
                     xr.StandartGalaxy = Nothing
+                    Strim.Close()
                     Return Nothing
                 End Try
 
@@ -494,6 +498,7 @@ Partial Module xr
                 End With
             Loop
             ' This is reached only when the file has no properties element.
+            Strim.Close()
             Return Nothing
         End If
     End Function
@@ -523,6 +528,7 @@ Partial Module xr
                 Catch ex As System.Xml.XmlException
                     MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
                     xr.StandartGalaxy = Nothing
+                    Strim.Close()
                     Return Nothing
                 End Try
                 With Strim
@@ -542,6 +548,7 @@ Partial Module xr
                     End If
                 End With
             Loop
+            Strim.Close()
             Return Nothing
         End If
     End Function
@@ -577,6 +584,7 @@ Partial Module xr
                 Catch ex As System.Xml.XmlException
                     MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
                     xr.StandartGalaxy = Nothing
+                    Strim.Close()
                     Return False
                 End Try
 
@@ -601,7 +609,7 @@ Partial Module xr
                                     Next
 
                                 Next
-                                If Not IsNothing(SecHighWay) Then
+                                If Founded AndAlso Not IsNothing(SecHighWay) Then
                                     Do
                                         Strim.Read()
                                         If .IsStartElement Then
