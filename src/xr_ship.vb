@@ -100,9 +100,9 @@ Public Class xr_ship
                 If InStr(shipstore.CargoType, " ") > 0 Then
                     cargofound = False
                     For Each cargo As String In cargos
-                        If InStr(LCase(shipstore.CargoType), LCase(cargo)) Then cargofound = True
-                        ' Leaves the keyword loop on the first keyword while nothing has matched
-                        ' yet; an empty cargos list leaves cargofound False.
+                        cargofound = InStr(LCase(shipstore.CargoType), LCase(cargo)) > 0
+                        ' Leaves the keyword loop on the first cargo that does not match; an
+                        ' empty cargos list leaves cargofound False.
                         If cargofound = False Then Exit For
                     Next
                     If cargofound Then Return True
@@ -213,7 +213,7 @@ Public Class xr_ship
                 If InStr(shipstore.CargoType, " ") > 0 Then
                     cargofound = False
                     For Each cargo As String In cargos
-                        If InStr(LCase(shipstore.CargoType), LCase(cargo)) Then cargofound = True
+                        cargofound = InStr(LCase(shipstore.CargoType), LCase(cargo)) > 0
                         If cargofound = False Then Exit For
                     Next
                     If cargofound Then UniversalStorageVolume += shipstore.CargoSize
@@ -232,7 +232,7 @@ Public Class xr_ship
                 If InStr(shipstore.CargoType, " ") > 0 Then
                     cargofound = False
                     For Each cargo As String In cargos
-                        If InStr(LCase(shipstore.CargoType), LCase(cargo)) Then cargofound = True
+                        cargofound = InStr(LCase(shipstore.CargoType), LCase(cargo)) > 0
                         If cargofound = False Then Exit For
                     Next
                     If cargofound Then UniversalStorageEmptyVolume -= shipstore.FilledVolume
