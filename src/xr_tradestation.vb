@@ -18,7 +18,7 @@ Public Class xr_tradestation
 
       If TradeWares IsNot Nothing Then
         For Each ware In TradeWares
-          If ware.WareId = wareId Then
+          If String.Equals(ware.WareId, wareId, StringComparison.OrdinalIgnoreCase) Then
             found = True
             Exit For
           End If
