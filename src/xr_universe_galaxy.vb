@@ -34,12 +34,14 @@ Partial Module xr
                 ' Sectors read before the error have already been changed in place. The shared
                 ' galaxy reference is cleared and False is returned.
                 MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
+                xtr.Close()
                 StandartGalaxy = Nothing
                 Return False
             End Try
 
             ' IsStartElement first moves past comments and processing instructions, so the Name
             ' tested next belongs to the content node it stops on.
+            Try
             If xtr.IsStartElement() = True Then
                 Select Case xtr.Name
                     Case "macro"
@@ -318,6 +320,13 @@ Partial Module xr
                         End If
                 End Select
             End If
+            Catch ex As XmlException
+                ' An error inside a sector macro is handled the same way as one in the outer read.
+                MsgBox(Localize.Text("[1001,301]: ") & vbLf & ex.Message, MsgBoxStyle.Critical)
+                xtr.Close()
+                StandartGalaxy = Nothing
+                Return False
+            End Try
         Loop
 
         xtr.Close()
