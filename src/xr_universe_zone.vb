@@ -604,7 +604,7 @@ Public Class xr_universe_zone
                     ' NPC stations on build spots are filtered by relation whether or not
                     ' CheckReputation is set. An unknown owner does not exclude them.
                     Dim owner As xr_universe_faction = CType(Form_Main.SelectedUniverse.Galaxy.Factions(buildcon.NPC_Station.Owner), xr_universe_faction)
-                    If owner Is Nothing OrElse owner.Relation(factionId) >= -10 Then
+                    If owner Is Nothing OrElse owner.Relation(factionId) > -10 Then
                         If buildcon.NPC_Station.Station.IsProduct(wareId) Then Return True
                     End If
                 End If
@@ -661,7 +661,7 @@ Public Class xr_universe_zone
                 If Not (buildcon.NPC_Station Is Nothing) Then
                     ' Relation is checked here even when CheckReputation is False.
                     Dim owner As xr_universe_faction = CType(Form_Main.SelectedUniverse.Galaxy.Factions(buildcon.NPC_Station.Owner), xr_universe_faction)
-                    If owner Is Nothing OrElse owner.Relation(factionId) >= -10 Then
+                    If owner Is Nothing OrElse owner.Relation(factionId) > -10 Then
                         If buildcon.NPC_Station.Station.IsResource(wareId) Then Return True
                     End If
                 End If
