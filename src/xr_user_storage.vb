@@ -29,8 +29,8 @@ Public Class user_storage
     Public Event Changed()
 
     ''' <summary>
-    ''' MemberwiseClone also copies the Changed handler list. Handlers on the original are
-    ''' therefore raised once for each ware that is re-added to the clone.
+    ''' MemberwiseClone also copies the Changed handler list. The clone's list is cleared
+    ''' before any ware is re-added, so handlers on the original are not raised.
     ''' </summary>
     Public Function Clone() As user_storage
         'Копируем
@@ -38,6 +38,7 @@ Public Class user_storage
 
         'Чистим
         tmp.Wares = Nothing
+        tmp.ChangedEvent = Nothing
 
         'Добавляем товары
         If IsNothing(mWares) = False Then
