@@ -87,6 +87,15 @@ Public Class ComplexTests
     End Sub
 
     <Fact>
+    Public Sub Complex_LastStationCut_LeavesNoResources()
+        Dim smeltery = Build(Alpha, "station_metals_macro", False)
+        Assert.NotNull(Main.SelectedComplex.Resources)
+        Main.ComplexTree.SelectedItem = smeltery
+        Main.Button_Cut.PerformClick()
+        Assert.Null(Main.SelectedComplex.Resources)
+    End Sub
+
+    <Fact>
     Public Sub NewStationButton_OpensANewStationToAdd()
         Dim plant = Build(Alpha, "station_energy_macro", False)
         Main.ComplexTree.SelectedItem = plant

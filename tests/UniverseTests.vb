@@ -117,6 +117,19 @@ Public Class UniverseTests
     End Sub
 
     <Fact>
+    Public Sub UniverseProperties_SpecialistsOnly_LeaveTheFabricsAsTheyAre()
+        Dim fabric As user_fabric = Main.SelectedUniverse.Galaxy("Zone01_connection").NPC_Station("station01_connection").Station("A")(1).Fabrics(1)
+        fabric.State = user_fabric.ProductionState.NotWorking
+        Later(Sub()
+                  XRB.My.MyProject.Forms.Form_Universe.Check_Specialist.Checked = True
+                  XRB.My.MyProject.Forms.Form_Universe.Button_Accept.PerformClick()
+              End Sub)
+        Main.Button_UniverseProperty.PerformClick()
+        Assert.Null(Failure)
+        Assert.Equal(user_fabric.ProductionState.NotWorking, fabric.State)
+    End Sub
+
+    <Fact>
     Public Sub UniverseClose_SelectsTheUniverseAbove()
         Main.Button_UniverseNew.PerformClick()
         Dim count = Main.Combo_Universe.Items.Count
