@@ -3,17 +3,17 @@ Imports System.Xml
 
 Partial Module user
 
-#Region "0. Declarations"
+#Region "Declarations"
 
-#Region "0.1. Members"
-
-#End Region
+#Region "Members"
 
 #End Region
 
-#Region "X.3. Read"
+#End Region
 
-#Region "X.3.1. ReadSaveGalaxy"
+#Region "Read"
+
+#Region "ReadSaveGalaxy"
 
     ''' <summary>
     ''' Reads from inside the universe element until the reader reaches an element named "universe".
