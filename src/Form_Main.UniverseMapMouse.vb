@@ -1,4 +1,3 @@
-Imports SOLNOZO.TheUniverse
 Imports System.Math
 Imports System.Drawing.Drawing2D
 

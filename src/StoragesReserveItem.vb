@@ -4,7 +4,6 @@ Option Strict On
 
 Imports System.Math
 Imports System.Drawing
-Imports xn
 
 Public Class StoragesReserveItem
 
