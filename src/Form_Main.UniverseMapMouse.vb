@@ -87,7 +87,7 @@ Partial Public Class Form_Main
     End Sub
 
     Private Sub Universe_Map_Panel_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Universe_Map_Panel.MouseDoubleClick
-        Dim Omr As Boolean = False
+        Dim StationOpened As Boolean = False
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             For Each mapobj As map_object In Me.Map_Objects
                 With mapobj
@@ -108,7 +108,7 @@ Partial Public Class Form_Main
                                         With My.Forms.Form_Station
                                             .Station = st : .ShowDialog()
                                         End With
-                                        Omr = True
+                                        StationOpened = True
                                         Me.Universe_Map_Panel_Paint(Nothing, Nothing)
                                         ' Ĺńëč ĺńňü îňęđűňîĺ îęíî ń öĺëĺâűěč ńőĺěŕěč ěîäóëĺé îáíîâčě ĺăî
                                         Me.Panel_UniverseWare_Paint(Nothing, Nothing)
@@ -122,7 +122,7 @@ Partial Public Class Form_Main
                                             .Station = st
                                             .ShowDialog()
                                         End With
-                                        Omr = True
+                                        StationOpened = True
                                         Me.Universe_Map_Panel_Paint(Nothing, Nothing)
                                         ' Ĺńëč ĺńňü îňęđűňîĺ îęíî ń öĺëĺâűěč ńőĺěŕěč ěîäóëĺé îáíîâčě ĺăî
                                         Me.Panel_UniverseWare_Paint(Nothing, Nothing)
@@ -138,7 +138,7 @@ Partial Public Class Form_Main
         End If
         ' A double-click that opened no station resets pan and zoom. This includes a double-click
         ' with another button or on empty space. The view level stays the same.
-        If Not Omr Then
+        If Not StationOpened Then
             ' Âîçâđŕůŕĺěń˙ â ďđĺäűäóůčé đĺćčě ďđîńěîňđŕ
             Me.Map_ResetView()
             Me.Universe_Map_Panel_Paint(Nothing, Nothing)

@@ -570,9 +570,9 @@ Partial Public Class Form_Main
                 ' centre. That puts the top of the text exactly on the marker's bottom edge.
                 Dim mY As Integer = CInt(PlanetRectangle.Y + PlanetRectangle.Height / 2 + textsize.Height / 2 + MinSizeZone)
                 'Display the text
-                Dim crabris As Brush = Brushes.WhiteSmoke
+                Dim NameBrush As Brush = Brushes.WhiteSmoke
 
-                g.DrawString(Name, SystemFont, crabris, mX, mY, Formatierung)
+                g.DrawString(Name, SystemFont, NameBrush, mX, mY, Formatierung)
 
                 If Planet.HasUserStations Then
                     ' The user-station dot has radius 3, half that of the zone marker.

@@ -76,9 +76,9 @@ Public Class WareMethodItem
     End Sub
 
     Private Sub LabelCaption_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelCaption.MouseEnter
-        Dim Fuu As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Underline)
+        Dim UnderlineFont As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Underline)
 
-        Me.LabelCaption.Font = Fuu
+        Me.LabelCaption.Font = UnderlineFont
         Me.Focus()
     End Sub
 

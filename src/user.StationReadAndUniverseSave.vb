@@ -7,7 +7,7 @@ Partial Module user
         Try
             With reader
                 Dim key As String = .GetAttribute("id")
-                Dim fabricWareComponentsOxygen As New Collection
+                Dim storagesWares As New Collection
                 If station Is Nothing Then station = Station_New(key)
                 ' Unknown station ids are reported, and their subtree is skipped. The read still
                 ' returns Succesful, so the rest of the file keeps loading.
@@ -291,10 +291,10 @@ Partial Module user
                                                                                                                 Dim exist As Boolean = False
                                                                                                                 ' Each ware id is kept only once in this list,
                                                                                                                 ' however many storages hold it.
-                                                                                                                For Each objWare As String In fabricWareComponentsOxygen
+                                                                                                                For Each objWare As String In storagesWares
                                                                                                                     If objWare = wareKey Then exist = True : Exit For
                                                                                                                 Next objWare
-                                                                                                                If Not exist Then fabricWareComponentsOxygen.Add(wareKey)
+                                                                                                                If Not exist Then storagesWares.Add(wareKey)
                                                                                                             Case Else
                                                                                                                 If Not .IsEmptyElement Then reader.Skip()
                                                                                                         End Select

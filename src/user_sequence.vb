@@ -334,19 +334,19 @@ Public Class user_sequence
 
         ' Sort
         If Sorted And Not buidres Is Nothing Then
-            Dim sotred_tmp As New SortedList(Of String, user_component)
+            Dim sorted_tmp As New SortedList(Of String, user_component)
             Dim i As Integer = 0
 
             For Each resource In buidres
                 ' The running index makes each key unique, so two components with the same
                 ' translated name do not collide in SortedList.Add. Equal names are then ordered
                 ' by the suffix as a string, so "_10" comes before "_2".
-                sotred_tmp.Add(xr.Get_Lang(resource.Component.Name) & "_" & i, resource)
+                sorted_tmp.Add(xr.Get_Lang(resource.Component.Name) & "_" & i, resource)
                 i += 1
             Next
 
             buidres = New Collection
-            For Each kvp As KeyValuePair(Of String, user_component) In sotred_tmp
+            For Each kvp As KeyValuePair(Of String, user_component) In sorted_tmp
                 buidres.Add(kvp.Value, kvp.Value.Component.Id)
             Next
         End If

@@ -143,9 +143,9 @@ Partial Module xr
 								If InStr(.GetAttribute("ref"), "cargo") Then
 									.Read()
 									Dim ware_add_ref As String = .GetAttribute("ref")
-									Dim CargotFile As Collection = Get_IndexedFiles(New Collection From {{ware_add_ref, ware_add_ref}}, FilesDestination)
-									If Not IsNothing(CargotFile) Then
-										For Each fContent As String In CargotFile
+									Dim CargoFile As Collection = Get_IndexedFiles(New Collection From {{ware_add_ref, ware_add_ref}}, FilesDestination)
+									If Not IsNothing(CargoFile) Then
+										For Each fContent As String In CargoFile
 											'parse ship's cargobay object
 											Read_Ship_Cargobay(fContent, ship)
 										Next

@@ -469,22 +469,22 @@ Public Class xr_universe_cluster
     Public Function MiningResources() As Collection
         Dim MiningWare As xr_ware
         Dim xColl1 As Collection = Nothing
-        Dim xBol1 As Boolean
+        Dim WareFound As Boolean
 
         Dim xRegion As xr_universe_region
         Dim TestWare As xr_ware
         For Each xRegion In mRegions
             For Each TestWare In xRegion.Resources
-                xBol1 = False
+                WareFound = False
                 If Not IsNothing(xColl1) Then
                     For Each MiningWare In xColl1
                         If MiningWare.Id = TestWare.Id Then
-                            xBol1 = True
+                            WareFound = True
                             Exit For
                         End If
                     Next
                 End If
-                If Not xBol1 Then
+                If Not WareFound Then
                     If IsNothing(xColl1) Then xColl1 = New Collection
                     ' The ware Id is used as the collection key, which the duplicate check above
                     ' keeps unique.
