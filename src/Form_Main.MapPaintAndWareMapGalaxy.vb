@@ -529,7 +529,7 @@ Partial Public Class Form_Main
                             ' Sectors owned by a faction whose relation to the player is -10 or
                             ' lower are drawn in red as hostile. Sectors without an owner, or
                             ' whose owner is not among the galaxy factions, keep the default blue.
-                            If Faction.Relation("player") <= -10 Then
+                            If Faction.Relation("player") <= relationEnemyForPlayer Then
                                 CenterBrush.Color = Color.DarkRed
                                 CenterPen.Color = Color.DarkRed
                                 SidePen.Color = Color.Red

@@ -246,7 +246,7 @@ Partial Public Class Form_Main
                     If fct Is Nothing = False Then
                         ' A relation to the player of -10 or lower marks the sector as hostile and
                         ' colors it red.
-                        If fct.Relation("player") <= -10 Then
+                        If fct.Relation("player") <= relationEnemyForPlayer Then
                             SectorBrush.Color = Color.DarkRed
                             rPen.Color = Color.DarkRed
                             rPenOwner.Color = Color.Red

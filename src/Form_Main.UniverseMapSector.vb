@@ -548,7 +548,7 @@ Partial Public Class Form_Main
                 If Planet.Owner Is Nothing = False Then
                     Dim factie As xr_universe_faction = Galaxy.Factions(Planet.Owner)
                     If factie Is Nothing = False Then
-                        If factie.Relation("player") <= -10 Then
+                        If factie.Relation("player") <= relationEnemyForPlayer Then
                             SphereBrush.Color = Drawing.Color.DarkRed
                             Stift.Color = Drawing.Color.DarkRed
                             Stift2.Color = Drawing.Color.Red

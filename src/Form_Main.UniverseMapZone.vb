@@ -330,7 +330,7 @@ Partial Public Class Form_Main
                     If Not UserFaction Is Nothing Then
                         ' A faction relation to "player" of -10 or lower draws the station in red
                         ' as hostile; a missing owner or unknown faction keeps the gray look.
-                        If UserFaction.Relation("player") <= -10 Then
+                        If UserFaction.Relation("player") <= relationEnemyForPlayer Then
                             DrawColor.Color = Color.DarkRed
                             Pen_Frame.Color = Color.Red
                         End If
@@ -417,7 +417,7 @@ Partial Public Class Form_Main
                 If Not NPCStation.Owner Is Nothing Then
                     Dim UserFaction As xr_universe_faction = XRU.Factions(NPCStation.Owner)
                     If Not UserFaction Is Nothing Then
-                        If UserFaction.Relation("player") <= -10 Then
+                        If UserFaction.Relation("player") <= relationEnemyForPlayer Then
                             DrawColor.Color = Color.DarkRed
                             Pen_Frame.Color = Color.Red
                         End If

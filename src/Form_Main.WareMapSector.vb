@@ -448,7 +448,7 @@ Partial Public Class Form_Main
           If ZoneOwner IsNot Nothing Then
             Dim ZoneOwnerRelation As Integer = ZoneOwner.Relation("player")
             ' Owners at relation -10 or below are drawn red. Unknown owners keep the default blue.
-            If ZoneOwnerRelation <= -10 Then
+            If ZoneOwnerRelation <= relationEnemyForPlayer Then
               SolidBrush_Sektor.Color = Color.DarkRed
 
               Pen_Sektor.Color = Color.DarkRed

@@ -126,7 +126,7 @@ Partial Public Class Form_Main
 				If station.Owner IsNot Nothing Then
 					Dim NPC_Faction As xr_universe_faction = MapGalaxy.Factions.Item(station.Owner)
 					' A relation of -10 or lower marks a hostile owner, drawn in red.
-					If (NPC_Faction IsNot Nothing) AndAlso (NPC_Faction.Relation("player") <= -10) Then
+					If (NPC_Faction IsNot Nothing) AndAlso (NPC_Faction.Relation("player") <= relationEnemyForPlayer) Then
 						RectBrush.Color = Color.DarkRed
 						myPen.Color = Color.Red
 					End If
@@ -174,7 +174,7 @@ Partial Public Class Form_Main
 				'verificamos si debemos dibujar los valores
 				If Check_WareReputation.Checked AndAlso station.Owner IsNot Nothing Then
 					Dim NPC_Faction As xr_universe_faction = MapGalaxy.Factions.Item(station.Owner)
-					If (NPC_Faction IsNot Nothing) AndAlso (NPC_Faction.Relation("player") <= -10) Then
+					If (NPC_Faction IsNot Nothing) AndAlso (NPC_Faction.Relation("player") <= relationEnemyForPlayer) Then
 						Continue For
 					End If
 				End If
@@ -242,7 +242,7 @@ Partial Public Class Form_Main
 					Dim myPen As New System.Drawing.Pen(Brushes.Gray, 3)
 					If station.Owner IsNot Nothing Then
 						Dim bFaction As xr_universe_faction = MapGalaxy.Factions.Item(station.Owner)
-						If (bFaction IsNot Nothing) AndAlso (bFaction.Relation("player") <= -10) Then
+						If (bFaction IsNot Nothing) AndAlso (bFaction.Relation("player") <= relationEnemyForPlayer) Then
 							RectBrush.Color = Color.DarkRed
 							myPen.Color = Color.Red
 						End If
@@ -284,7 +284,7 @@ Partial Public Class Form_Main
 					'verificamos si debemos dibujar los valores
 					If Check_WareReputation.Checked AndAlso station.Owner IsNot Nothing Then
 						Dim bFaction As xr_universe_faction = MapGalaxy.Factions.Item(station.Owner)
-						If (bFaction IsNot Nothing) AndAlso (bFaction.Relation("player") <= -10) Then
+						If (bFaction IsNot Nothing) AndAlso (bFaction.Relation("player") <= relationEnemyForPlayer) Then
 							Continue For
 						End If
 					End If

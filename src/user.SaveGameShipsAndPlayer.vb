@@ -500,7 +500,7 @@ player_modifiers_next_element_2:
                     ' always included.
                     If CheckReputation = True AndAlso Not cStation.Owner Is Nothing Then
                         Dim cFaction As xr_universe_faction = Form_Main.SelectedUniverse.Galaxy.Factions(cStation.Owner)
-                        If Not cFaction Is Nothing AndAlso cFaction.Relation("player") <= -10 Then GoTo naechste_npcstation
+                        If Not cFaction Is Nothing AndAlso cFaction.Relation("player") <= relationEnemyForPlayer Then GoTo naechste_npcstation
                     End If
                     ' In offers mode only the price mask is used. Time and OnlyProducingFabrics
                     ' then affect nothing but the Time stored on new items.
@@ -551,7 +551,7 @@ naechste_npcstation:
                 If Not cBuildcon.NPC_Station Is Nothing AndAlso Not cBuildcon.NPC_Station.Station Is Nothing Then
                     If CheckReputation = True AndAlso Not cBuildcon.NPC_Station.Owner Is Nothing Then
                         Dim cFaction As xr_universe_faction = Form_Main.SelectedUniverse.Galaxy.Factions(cBuildcon.NPC_Station.Owner)
-                        If Not cFaction Is Nothing AndAlso cFaction.Relation("player") <= -10 Then GoTo naechste_buildcon
+                        If Not cFaction Is Nothing AndAlso cFaction.Relation("player") <= relationEnemyForPlayer Then GoTo naechste_buildcon
                     End If
                     If Offers = True Then
                         stationbalance = cBuildcon.NPC_Station.Station.Balance_Offers(AveragePriceCheckMask)

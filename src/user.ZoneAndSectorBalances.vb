@@ -32,7 +32,7 @@ Partial Module user
                         ' is always counted.
                         If CheckReputation = True AndAlso NPC_Station.Owner Is Nothing = False Then
                             SFaction = Form_Main.SelectedUniverse.Galaxy.Factions.Item(NPC_Station.Owner)
-                            If SFaction Is Nothing = False AndAlso SFaction.Relation("player") <= -10 Then
+                            If SFaction Is Nothing = False AndAlso SFaction.Relation("player") <= relationEnemyForPlayer Then
                                 Continue For
                             End If
                         End If
@@ -160,7 +160,7 @@ Partial Module user
                         ' site before its balances are computed.
                         If CheckReputation = True AndAlso Buildcon.NPC_Station.Owner Is Nothing = False Then
                             SFaction = Form_Main.SelectedUniverse.Galaxy.Factions.Item(Buildcon.NPC_Station.Owner)
-                            If SFaction Is Nothing = False AndAlso SFaction.Relation("player") <= -10 Then
+                            If SFaction Is Nothing = False AndAlso SFaction.Relation("player") <= relationEnemyForPlayer Then
                                 Continue For
                             End If
                         End If
