@@ -300,12 +300,12 @@ Partial Public Class Form_Main
                                 If Zone.SplinetubesPoints.Count > 0 Then
                                     'Tube Existiert mindestens ein POINT =)
 
-                                    Dim TubeObnCunt As Integer = Zone.SplinetubesPoints.Count
+                                    Dim TubeObnCount As Integer = Zone.SplinetubesPoints.Count
                                     Dim TubeObnC As Integer
                                     ' Points are read from index 1 to Count. The array grows by
                                     ' one each step with ReDim Preserve, so each array index is
                                     ' one less than its point index.
-                                    For TubeObnC = 1 To TubeObnCunt
+                                    For TubeObnC = 1 To TubeObnCount
                                         With DirectCast(Zone.SplinetubesPoints.Item(TubeObnC), xr_universe_position)
 
                                             DrawTubeX = CSng(.X / ASW) + DrawCenterX
@@ -404,9 +404,9 @@ Partial Public Class Form_Main
                         g.DrawLine(Stift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
                         Dim DrawStift As New Pen(Brushes.LightGreen, 1)
                         If Collor = True Then
-                            Dim bla As New AdjustableArrowCap(3, 3)
-                            DrawStift.CustomEndCap = bla
-                            bla.Dispose()
+                            Dim ArrowCap As New AdjustableArrowCap(3, 3)
+                            DrawStift.CustomEndCap = ArrowCap
+                            ArrowCap.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
@@ -492,9 +492,9 @@ Partial Public Class Form_Main
                         g.DrawLine(Stift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
                         Dim DrawStift As New Pen(Brushes.LightGreen, 1)
                         If Collor = True Then
-                            Dim bla As New AdjustableArrowCap(3, 3)
-                            DrawStift.CustomEndCap = bla
-                            bla.Dispose()
+                            Dim ArrowCap As New AdjustableArrowCap(3, 3)
+                            DrawStift.CustomEndCap = ArrowCap
+                            ArrowCap.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
