@@ -5,7 +5,7 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form_Main
     Inherits System.Windows.Forms.Form
 
-    Private VersionTag As String = "." & CStr(CInt(My.Application.Info.Version.MajorRevision)) & "." & CStr(My.Application.Info.Version.Build)
+    Private VersionTag As String = "." & CStr(My.Application.Info.Version.MajorRevision) & "." & CStr(My.Application.Info.Version.Build)
     Private Initialized As Boolean = False
     ''' <summary>
     ''' Because this is WithEvents, assigning another station moves the Handles-clause handlers to
