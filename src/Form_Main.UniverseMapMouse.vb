@@ -475,25 +475,25 @@ Partial Public Class Form_Main
                             End If
                             ' Ňî÷ęŕ ďĺđĺőîäŕ
                             If TypeOf .Tag Is xr_universe_zone_gate Then
-                                Dim gateag As xr_universe_zone_gate = CType(.Tag, xr_universe_zone_gate)
-                                Select Case gateag.WayType
+                                Dim gate As xr_universe_zone_gate = CType(.Tag, xr_universe_zone_gate)
+                                Select Case gate.WayType
                                     Case xr_universe_zone_gate.WayTypes.Highway
-                                        Dim hw As xr_universe_highway = CType(gateag.Way, xr_universe_highway)
+                                        Dim hw As xr_universe_highway = CType(gate.Way, xr_universe_highway)
                                         Dim sc As xr_universe_sector = hw.Sector
-                                        Select Case gateag.GateType
+                                        Select Case gate.GateType
                                             Case xr_universe_zone_gate.GateTypes.EntryGate
                                                 ' Âőîä
-                                                Dim z As xr_universe_zone = sc(gateag.Way.ExitPoint.Zone)
+                                                Dim z As xr_universe_zone = sc(gate.Way.ExitPoint.Zone)
                                                 Description = Replace(xr.Localize.Text("[4,20]"), "%%1", xr.Get_Lang(z.Name))
                                             Case xr_universe_zone_gate.GateTypes.ExitGate
                                                 ' Âűőîä
-                                                Dim z As xr_universe_zone = sc(gateag.Way.EntryPoint.Zone)
+                                                Dim z As xr_universe_zone = sc(gate.Way.EntryPoint.Zone)
                                                 Description = Replace(xr.Localize.Text("[4,21]"), "%%1", xr.Get_Lang(z.Name))
                                         End Select
                                     Case xr_universe_zone_gate.WayTypes.JumpWay
                                         ' äë˙ âűőîäŕ îňńţäŕ - ńďčńîę çâ¸çäíűő ńčńňĺě, äîńňóďíűő äë˙ ďđűćęŕ
                                         ' Äë˙ âőîäŕ - íĺ.cň ďóíęňîâ âűőîäŕ
-                                        Dim jw As xr_universe_jumpway = CType(gateag.Way, xr_universe_jumpway)
+                                        Dim jw As xr_universe_jumpway = CType(gate.Way, xr_universe_jumpway)
                                         ' A gate whose way is not a jumpway falls back to the
                                         ' generic text.
                                         If Not jw Is Nothing Then
@@ -504,7 +504,7 @@ Partial Public Class Form_Main
                                             ' overwrites Description, so the text names only the
                                             ' last such destination in the list. Destinations
                                             ' whose name matches the current cluster are skipped.
-                                            For Each d As xr_universe_jumpway_destination In gateag.Way.Destinations
+                                            For Each d As xr_universe_jumpway_destination In gate.Way.Destinations
                                                 ' Âű˙âčě íŕçâŕíčĺ ęëŕńňĺđŕ
                                                 Dim cn As String = xr.Get_Lang(galaxy.Clusters(d.Cluster).Name)
                                                 If ClusterName <> cn Then
@@ -515,16 +515,16 @@ Partial Public Class Form_Main
                                             Description = xr.Localize.Text("[4,24]")
                                         End If
                                     Case xr_universe_zone_gate.WayTypes.SecHighway
-                                        Dim sw As xr_universe_sechighway = CType(gateag.Way, xr_universe_sechighway)
+                                        Dim sw As xr_universe_sechighway = CType(gate.Way, xr_universe_sechighway)
                                         Dim cl As xr_universe_cluster = sw.Cluster
-                                        Select Case gateag.GateType
+                                        Select Case gate.GateType
                                             Case xr_universe_zone_gate.GateTypes.EntryGate
                                                 ' Âőîä
-                                                Dim s As xr_universe_sector = cl(gateag.Way.ExitPoint.Sector)
+                                                Dim s As xr_universe_sector = cl(gate.Way.ExitPoint.Sector)
                                                 Description = Replace(xr.Localize.Text("[4,18]"), "%%1", xr.Get_Lang(s.Name))
                                             Case xr_universe_zone_gate.GateTypes.ExitGate
                                                 ' Âűőîä
-                                                Dim s As xr_universe_sector = cl(gateag.Way.EntryPoint.Sector)
+                                                Dim s As xr_universe_sector = cl(gate.Way.EntryPoint.Sector)
                                                 Description = Replace(xr.Localize.Text("[4,19]"), "%%1", xr.Get_Lang(s.Name))
                                         End Select
                                 End Select

@@ -102,12 +102,12 @@ Public Class OffersGroup
         Else
             ' Every element must be a user_offers_item, or the loop throws InvalidCastException.
             For Each i As user_offers_item In mOffers
-                Dim hrt As New OfferItem
-                hrt.OffersType = Me.mOffersType
-                hrt.Offer = i
-                hrt.Dock = System.Windows.Forms.DockStyle.Top
-                Call Panel_Content.Controls.Add(hrt)
-                With hrt
+                Dim offerControl As New OfferItem
+                offerControl.OffersType = Me.mOffersType
+                offerControl.Offer = i
+                offerControl.Dock = System.Windows.Forms.DockStyle.Top
+                Call Panel_Content.Controls.Add(offerControl)
+                With offerControl
                     .BringToFront()
                     .Refresh()
                     mExpandedHeight += .Height

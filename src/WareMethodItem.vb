@@ -83,9 +83,9 @@ Public Class WareMethodItem
     End Sub
 
     Private Sub LabelCaption_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabelCaption.MouseLeave
-        Dim Fr As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Regular)
+        Dim RegularFont As New Font(Me.LabelCaption.Font, System.Drawing.FontStyle.Regular)
 
-        Me.LabelCaption.Font = Fr
+        Me.LabelCaption.Font = RegularFont
     End Sub
 #End Region
 
