@@ -300,12 +300,12 @@ Partial Public Class Form_Main
                                 If Zone.SplinetubesPoints.Count > 0 Then
                                     'Tube Existiert mindestens ein POINT =)
 
-                                    Dim TubeObnCunt As Integer = Zone.SplinetubesPoints.Count
+                                    Dim TubeObnCount As Integer = Zone.SplinetubesPoints.Count
                                     Dim TubeObnC As Integer
                                     ' Points are read from index 1 to Count. The array grows by
                                     ' one each step with ReDim Preserve, so each array index is
                                     ' one less than its point index.
-                                    For TubeObnC = 1 To TubeObnCunt
+                                    For TubeObnC = 1 To TubeObnCount
                                         With DirectCast(Zone.SplinetubesPoints.Item(TubeObnC), xr_universe_position)
 
                                             DrawTubeX = CSng(.X / ASW) + DrawCenterX
@@ -404,9 +404,9 @@ Partial Public Class Form_Main
                         g.DrawLine(Stift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
                         Dim DrawStift As New Pen(Brushes.LightGreen, 1)
                         If Collor = True Then
-                            Dim bla As New AdjustableArrowCap(3, 3)
-                            DrawStift.CustomEndCap = bla
-                            bla.Dispose()
+                            Dim ArrowCap As New AdjustableArrowCap(3, 3)
+                            DrawStift.CustomEndCap = ArrowCap
+                            ArrowCap.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
@@ -492,9 +492,9 @@ Partial Public Class Form_Main
                         g.DrawLine(Stift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
                         Dim DrawStift As New Pen(Brushes.LightGreen, 1)
                         If Collor = True Then
-                            Dim bla As New AdjustableArrowCap(3, 3)
-                            DrawStift.CustomEndCap = bla
-                            bla.Dispose()
+                            Dim ArrowCap As New AdjustableArrowCap(3, 3)
+                            DrawStift.CustomEndCap = ArrowCap
+                            ArrowCap.Dispose()
                         End If
                         Collor = Not Collor
                         g.DrawLine(DrawStift, ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI), ObenConUni_PoinIntArray(ConObenUni_PoinIntArrayI + 1))
@@ -548,7 +548,7 @@ Partial Public Class Form_Main
                 If Planet.Owner Is Nothing = False Then
                     Dim factie As xr_universe_faction = Galaxy.Factions(Planet.Owner)
                     If factie Is Nothing = False Then
-                        If factie.Relation("player") <= -10 Then
+                        If factie.Relation("player") <= relationEnemyForPlayer Then
                             SphereBrush.Color = Drawing.Color.DarkRed
                             Stift.Color = Drawing.Color.DarkRed
                             Stift2.Color = Drawing.Color.Red
@@ -570,9 +570,9 @@ Partial Public Class Form_Main
                 ' centre. That puts the top of the text exactly on the marker's bottom edge.
                 Dim mY As Integer = CInt(PlanetRectangle.Y + PlanetRectangle.Height / 2 + textsize.Height / 2 + MinSizeZone)
                 'Display the text
-                Dim crabris As Brush = Brushes.WhiteSmoke
+                Dim NameBrush As Brush = Brushes.WhiteSmoke
 
-                g.DrawString(Name, SystemFont, crabris, mX, mY, Formatierung)
+                g.DrawString(Name, SystemFont, NameBrush, mX, mY, Formatierung)
 
                 If Planet.HasUserStations Then
                     ' The user-station dot has radius 3, half that of the zone marker.
