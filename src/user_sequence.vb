@@ -849,13 +849,7 @@ Public Class user_sequence
                 Dim sorted_tmp As New SortedList(Of String, user_product)
 
                 For Each res In result
-                    Dim key As String = xr.Get_Lang(res.Ware.Name)
-                    Dim postfix As Integer = 1
-                    While sorted_tmp.ContainsKey(key)
-                        key = xr.Get_Lang(res.Ware.Name) & "_" & postfix
-                        postfix += 1
-                    End While
-                    sorted_tmp.Add(key, res)
+                    sorted_tmp.Add(xr.Get_Lang(res.Ware.Name) & vbTab & res.Ware.Id, res)
                 Next
 
                 result = New Collection

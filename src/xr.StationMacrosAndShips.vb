@@ -496,10 +496,9 @@ Partial Module xr
                                             stationWaresMode = True
                                             wareItem = Get_WaresByRef(.GetAttribute("ref"))
                                             ' buildMethod comes from a build element earlier in
-                                            ' properties. If none came first, the default
-                                            ' production method is used, as in the queue and
-                                            ' wares branches.
-                                            If buildMethod = "" Then buildMethod = "default"
+                                            ' properties. If none came first it is still blank
+                                            ' here, because the default is only applied in the
+                                            ' queue and wares branches.
                                             buildProductionItem = Nothing
                                             If wareItem IsNot Nothing Then buildProductionItem = wareItem(buildMethod)
                                             If buildProductionItem IsNot Nothing Then
@@ -678,7 +677,6 @@ Partial Module xr
                 Exit Do
             Loop
 
-            If IsNothing(reader) = False Then reader.Close()
             Return True
         End With
         Finally

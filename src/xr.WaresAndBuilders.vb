@@ -306,8 +306,6 @@ Partial Module xr
             Reader.Close()
         End Try
 
-        If Not IsNothing(Reader) Then Reader.Close()
-
         ' Ship wares whose component ref contains "_old_" are dropped before ship files are read.
         For Each Ware In Wares
             If Ware.Transport <> "ship" Then Continue For
@@ -623,8 +621,6 @@ Partial Module xr
             Finally
                 Reader.Close()
             End Try
-
-            If Not IsNothing(Reader) Then Reader.Close()
 
         Next
 
