@@ -281,6 +281,7 @@ Public Class Form_Building
         'Read builds and upgrades
         Me.buildResources = Nothing
         Me.upgrades = Nothing
+        Me.cargos = Nothing
         graph.Dispose()
         Me.PanelCaption.Controls.Clear()
 
@@ -299,7 +300,8 @@ Public Class Form_Building
         ' the old flags throws and falls back to True, and ids that are no longer present are
         ' dropped. Ware ids must be unique, or Add throws.
         Dim newBuildResourceFlags As New Collection
-        For Each item As user_resource In resources
+        ' Resources is Nothing for a station whose stages carry no build resources.
+        For Each item As user_resource In If(resources, New Collection)
             Dim bIsUsed As Boolean = True
             If Not IsNothing(user.BuildResourcesFlags) Then
                 Try
@@ -969,6 +971,7 @@ Public Class Form_Building
     Private Sub ButtonShipAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_ShipAdd.Click
         ' Each added ship is a clone, so every row loads into its own copy. Its Key must differ
         ' from those already in ships, or Add throws.
+        If Me.ComboShips.SelectedItem Is Nothing Then Exit Sub
         Dim ship As xr_ship = CType(Me.ComboShips.SelectedItem, xr_ship).Clone
         If Me.ships IsNot Nothing Then
             Dim index As Integer = Me.ships.Count + 1

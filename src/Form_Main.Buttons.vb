@@ -191,7 +191,7 @@ Partial Public Class Form_Main
         If Not IsNothing(this.Buildcon) Then
             For Each station As user_station In SelectedComplex.Stations
                 If (Not IsNothing(station.Buildcon)) _
-                AndAlso station.Zone.Id = this.Zone.Id And _
+                AndAlso station.Zone.Id = this.Zone.Id AndAlso _
                 station.Buildcon.Key = this.Buildcon.Key Then
                     this.Buildcon = Nothing
                     Exit For

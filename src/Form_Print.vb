@@ -251,7 +251,8 @@ Public Class Form_Print
     End Sub
     '''<summary>Sets landscape setting</summary>
     Private Sub Check_Landscape_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_Landscape.CheckedChanged
-        printSettings.Printer.Landscape = Check_Landscape.Checked
+        ' The paper combo calls this too, before SetSettings has put the stored flag in the box.
+        If sender Is Check_Landscape Then printSettings.Printer.Landscape = Check_Landscape.Checked
         ' Mono leaves PrintableArea empty and draws from the paper's corner, so there the whole
         ' paper is the printable area; its Bounds are the paper less the margins.
         Dim paper As Printing.PaperSize = printDoc.PrinterSettings.DefaultPageSettings.PaperSize

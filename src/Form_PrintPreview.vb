@@ -63,11 +63,13 @@ Public Class Form_PrintPreview
     ''' </summary>
     Private Sub Panel_Preview_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel_Preview.Paint
         myContext = BufferedGraphicsManager.Current
-        myBuffer = myContext.Allocate(Panel_Preview.CreateGraphics(), _
+        Dim panelGraphics As Graphics = Panel_Preview.CreateGraphics()
+        myBuffer = myContext.Allocate(panelGraphics, _
               Panel_Preview.DisplayRectangle)
         Call CreatePreview(myBuffer.Graphics)
-        myBuffer.Render(Panel_Preview.CreateGraphics())
+        myBuffer.Render(panelGraphics)
         myBuffer.Dispose()
+        panelGraphics.Dispose()
         myContext.Dispose()
         SetButtons()
     End Sub

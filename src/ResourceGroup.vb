@@ -14,10 +14,11 @@ Public Class ResourceGroup
     End Enum
 
     Public Enum ProductPrices
-        Min = 0
-        Average = 1
-        Max = 2
-        OnShipYard = 3
+        User = 0
+        Min = 1
+        Average = 2
+        Max = 3
+        OnShipYard = 4
     End Enum
 
     Structure PricesCaptionText

@@ -212,8 +212,8 @@ Public Class StationGroup_Economics_Item
             LabelStatus.Show()
             PanelStorage.Hide()
 
-            ' Bold font for the status text of a module that is not producing. It is disposed at
-            ' the end.
+            ' Bold font for the status text of a module that is not producing. The label keeps it,
+            ' so it is not disposed.
             Dim oFont As New Font(Me.Font, FontStyle.Bold)
 
             If IsNothing(mFabric) = False Then

@@ -36,10 +36,10 @@ Public Class StationProductionPage
         Set(ByVal value As Boolean)
             Me.mOnlyProducingFabrics = value
 
-            ' While the page is hidden, only the mode is stored and the flag is not set. A later
-            ' Refresh rebuilds the page only if something else has set the flag.
+            ' While the page is hidden, only the mode and the flag are stored; the next Refresh
+            ' rebuilds the page.
+            If Not Me.mStation Is Nothing Then Me.mStation.NeedRefreshPage = True
             If Me.Visible Then
-                If Not Me.mStation Is Nothing Then Me.mStation.NeedRefreshPage = True
                 Me.Refresh()
             End If
         End Set

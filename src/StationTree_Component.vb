@@ -156,8 +156,6 @@ Public Class StationTree_Component
 
                 End Select
 
-                ' Libera memoria
-
                 ' Establece en que estado se encuentra
                 Selected = mSelected
 
@@ -179,7 +177,7 @@ Public Class StationTree_Component
             ' Establece el estado de la factoría
             If Not IsNothing(aStorage) Then
                 ' Asocia la instancia al evento
-                If IsNothing(mStorage) Then mStorage = aStorage
+                mStorage = aStorage
                 ' Muestra la información
                 mCaptionColor = Color.Green
                 If aStorage.Volume > 0 Then
@@ -215,7 +213,7 @@ Public Class StationTree_Component
             ' Establece el estado de la factoría
             If Not IsNothing(aFabric) Then
                 ' Asocia la instancia al evento
-                If IsNothing(mFabric) Then mFabric = aFabric
+                mFabric = aFabric
                 ' Muestra % el daño de la fábrica
                 aSize = mFabric.Hull / mFabric.Component.Hull
                 If aSize < 1 Then

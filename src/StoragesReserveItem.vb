@@ -60,12 +60,13 @@ Public Class StoragesReserveItem
 
                 ' Get hours, minutes or seconds
                 If i = 1 Then
-                    v = CInt(Truncate(d))
+                    v = CInt(Truncate(Round(d, 9)))
                     d -= v
                 Else
                     ' Each later pass scales the leftover fraction by 60 and truncates, so minutes
-                    ' and seconds are never rounded up.
-                    v = CInt(Truncate(60 * d))
+                    ' and seconds are never rounded up. Rounding to 9 places first drops the binary
+                    ' error, so 1.2 hours gives 01:12:00 and not 01:11:59.
+                    v = CInt(Truncate(Round(60 * d, 9)))
                     d = 60 * d - v
                 End If
 

@@ -1454,7 +1454,7 @@ Module print
     ''' Draws one summary row. The caption cell is as wide as the name column plus two number
     ''' columns and is right-aligned; the value sits in the next column.
     ''' </summary>
-    Private Sub Print_Total_Item(ByVal Caption As String, ByVal Value As Integer, ByVal g As Graphics, ByRef page As print_page, ByRef dx As Single, ByRef dy As Single)
+    Private Sub Print_Total_Item(ByVal Caption As String, ByVal Value As Long, ByVal g As Graphics, ByRef page As print_page, ByRef dx As Single, ByRef dy As Single)
         Dim Font As Font = Nothing
         Dim sf As StringFormat = Nothing
         Dim text As String = ""

@@ -705,7 +705,7 @@ Public Class user_station
             End If
 
             ' Secondaries are checked only while the secondaryresource specialist is on.
-            If mSecondaryALL IsNot Nothing AndAlso Specialist("secondaryresource").Used Then
+            If mSecondaryALL IsNot Nothing AndAlso Specialist("secondaryresource") IsNot Nothing AndAlso Specialist("secondaryresource").Used Then
                 For Each tmpProduct As user_product In mSecondaryALL
                     If radar = True And Zone.Sector.Cluster.WareAvailable(tmpProduct.Ware.Id, race, CheckReputation) = False Then Return StationProductionExclamation.SecondaryResourceUnavailable
                     If radar = False And Zone.Sector.WareAvailable(tmpProduct.Ware.Id, race, CheckReputation) = False Then Return StationProductionExclamation.SecondaryResourceUnavailable
@@ -1406,7 +1406,8 @@ Public Class user_station
 
     ''' <summary>
     ''' Merges primary, secondary and shipyard resources into one supply list. A resource whose ware
-    ''' is already in mProductions is added to that production's amount instead of being listed.
+    ''' is already in the productions of the same mode is added to that production's amount
+    ''' instead of being listed.
     ''' </summary>
     Private Sub Calculate_Resources(Optional ByVal OnlyProducingFabrics As Boolean = True)
         Dim tmpResources As Collection = Nothing
@@ -1428,15 +1429,16 @@ Public Class user_station
                         resources2 = Nothing
                     End If
                 Case 3
-                    ' Shipyard needs for all stages, scaled to the current production time.
-                    resources2 = Me.Shipyard_Resources(ProductionTime(OnlyProducingFabrics), CalculationStages.ForAllStages)
+                    ' Shipyard needs for all stages, scaled to the current production time. With a
+                    ' zone the primary list already holds them (Calculate_Resources(Primary)).
+                    If Zone Is Nothing Then resources2 = Me.Shipyard_Resources(ProductionTime(OnlyProducingFabrics), CalculationStages.ForAllStages)
             End Select
             If Not resources2 Is Nothing Then
                 For Each tmpResource In resources2
                     bFound = False
                     'if ware is product, then substract
-                    If Not mProductions Is Nothing Then
-                        For Each tmpProduction In mProductions
+                    If Not Me.Productions(OnlyProducingFabrics) Is Nothing Then
+                        For Each tmpProduction In Me.Productions(OnlyProducingFabrics)
                             If tmpProduction.Ware.Id = tmpResource.Ware.Id Then
                                 bFound = True
                                 ' Resource amounts are negative, so this lowers the production's

@@ -267,4 +267,71 @@ Public Class ComplexTests
             Assert.True(user.BuildResourcesFlags.Count > 0)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ShipsLoading_BuildResourcesSwitchedOff_LeaveNoShipToAdd()
+        Dim plant = Build(Alpha, "station_energy_macro", True)
+        Using dialog As New Form_Building With {.station = plant}
+            dialog.SetTable()
+            Assert.True(dialog.ComboShips.Items.Count > 0)
+            Try
+                For Each flag As user_calc_flag In user.BuildResourcesFlags
+                    flag.UsedOnCalc = False
+                Next
+                dialog.SetTable()
+                Assert.Equal(0, dialog.ComboShips.Items.Count)
+                dialog.GetType().GetMethod("ButtonShipAdd_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog, {dialog.Button_ShipAdd, EventArgs.Empty})
+                Assert.Equal(0, dialog.PanelShips.Controls.Count)
+            Finally
+                For Each flag As user_calc_flag In user.BuildResourcesFlags
+                    flag.UsedOnCalc = True
+                Next
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Station_WithABuildSpotPastedBesideOneWithout_IsAdded()
+        Build(Alpha, "station_energy_macro", False)
+        Dim plant = Build(Alpha, "station_energy_macro", False)
+        Dim zone As xr_universe_zone = xr.StandartGalaxy.Clusters.Item(1).Sectors.Item(1).Zones.Item(1)
+        Dim spot As New xr_universe_buildcon With {.Key = "buildcon" & zone.Buildcons.Count + 1, .NotDefault = 1, .Zone = zone,
+            .Position = New xr_universe_position}
+        zone.Buildcons.Add(spot, spot.Key)
+        Try
+            plant.Buildcon = spot
+            Main.ComplexTree.SelectedItem = plant
+            Main.Button_Copy.PerformClick()
+            Main.Button_Paste.PerformClick()
+            Assert.Equal(3, Main.SelectedComplex.Stations.Count)
+        Finally
+            zone.Buildcons.Remove(spot.Key)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Station_WithItsConsumersStopped_KeepsTheProductAndTheAllFabricsNeed()
+        Dim farm = Build(Beta, "station_food_macro", True)
+        farm("A")(2).Fabrics(1).State = user_fabric.ProductionState.Stopping
+        farm("B")(1).Fabrics(1).State = user_fabric.ProductionState.Stopping
+        farm.Initialize()
+        Assert.Equal(60.0, CDbl(farm.Products(True)("water").Amount))
+        Assert.Equal(-60.0, CDbl(farm.Resources(False)("water").Amount))
+    End Sub
+
+    <Fact>
+    Public Sub PriceGroup_SetFromCode_ShowsThatPrice()
+        Main.ComplexTree.SelectedItem = Build(Alpha, "station_metals_macro", False)
+        Dim group As ResourceGroup = Main.StationBalance.Products
+        group.ProductPrice = ResourceGroup.ProductPrices.Max
+        Assert.Equal(xr.Localize.Text("[99,14]"), group.ComboPrice.Text)
+        group.ProductPrice = ResourceGroup.ProductPrices.Average
+    End Sub
+
+    <Fact>
+    Public Sub StorageReserve_OfAFractionOfAnHour_ShowsWholeMinutes()
+        Dim item As New StoragesReserveItem
+        item.SetValues(1000, 1.2)
+        Assert.Equal("01:12:00", item.LabelReserve.Text)
+    End Sub
 End Class

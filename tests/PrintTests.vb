@@ -78,6 +78,20 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub PrintDialog_KeepsTheStoredLandscapeOrientation()
+        Main.PrintSettings.Printer.Landscape = True
+        Dim dialog As Form_Print = XRB.My.MyProject.Forms.Form_Print
+        dialog.Show()
+        Try
+            Assert.True(dialog.Check_Landscape.Checked)
+            Assert.True(Main.PrintSettings.Printer.PageSize.Width > Main.PrintSettings.Printer.PageSize.Height)
+        Finally
+            dialog.Close()
+            Main.PrintSettings.Printer.Landscape = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Complex_BalanceOfTwoStationsPrintsOnOnePdfPage()
         Assert.Equal(2, Main.SelectedComplex.Stations.Count)
         Dim folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
