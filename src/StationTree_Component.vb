@@ -263,11 +263,13 @@ Public Class StationTree_Component
                                     SetDropDownList(aProducts)
                                     LabelParam2.Hide()
                                     ComboProducts.Show()
-                                    ' Items.Clear leaves SelectedIndex at -1, so setting it to 0
-                                    ' always raises SelectedIndexChanged, which stores the first
+                                    ' Items.Clear leaves SelectedIndex at -1, so setting it
+                                    ' always raises SelectedIndexChanged, which stores the
                                     ' product and raises SelectedProductChanged; the
-                                    ' single-product case has to raise that event itself.
-                                    ComboProducts.SelectedIndex = 0
+                                    ' single-product case has to raise that event itself. The
+                                    ' product picked before, found by name, stays selected;
+                                    ' otherwise the first one is.
+                                    ComboProducts.SelectedIndex = If(mSelectedProduct Is Nothing, 0, Math.Max(0, ComboProducts.FindStringExact(mSelectedProduct.Name)))
 
                             End Select
                         Else
@@ -484,6 +486,8 @@ Public Class StationTree_Component
     End Sub
 
     Private Sub mFabric_StateChanged() Handles mFabric.StateChanged
+        ' A row the tree has disposed still hears its fabric, and it cannot draw its combo.
+        If IsDisposed Then Exit Sub
         SetFabricState()
     End Sub
 

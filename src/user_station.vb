@@ -2905,7 +2905,7 @@ Public Class user_station
         If mZone_For_NPC_Station IsNot Nothing And tmpTradeWares IsNot Nothing And Offers IsNot Nothing Then
             ' Limits are set only for NPC stations. With a buy offer the limit becomes its desired
             ' amount plus the stock already in storage; without one, the stock is added to the
-            ' current limit. The ware objects are changed in place.
+            ' current limit. Only the copies made above are changed.
             For Each tradeware As xr_tradestation_ware In tmpTradeWares
                 Dim offerItem As user_offers_item = Offers.Buy(tradeware.WareId)
                 If offerItem IsNot Nothing Then

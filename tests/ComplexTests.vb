@@ -334,4 +334,25 @@ Public Class ComplexTests
         item.SetValues(1000, 1.2)
         Assert.Equal("01:12:00", item.LabelReserve.Text)
     End Sub
+
+    <Fact>
+    Public Sub ProductPicked_InTheStationTree_StaysPickedWhenTheFabricStopsAndStarts()
+        Dim stage = Build(Alpha, "station_metals_macro", False)("A")(1)
+        Dim fabricModule As xr_component = Nothing
+        For Each component As xr_component In user.Station_GetById(stage.Sequence.Station.Id)("A")(1).Components
+            If component.ComponentClass = "production" Then fabricModule = component
+        Next
+        ' No module in the stand-in game makes two wares, so this one makes water too for the test.
+        fabricModule.Productions.Add(xr.Wares("water").Productions(1), "water")
+        Try
+            Dim row As New StationTree_Component With {.Stage = stage, .Component = fabricModule, .Enabled = True}
+            row.ComboProducts.SelectedIndex = 1
+            stage.Fabric(fabricModule.Connection).State = user_fabric.ProductionState.Stopping
+            stage.Fabric(fabricModule.Connection).State = user_fabric.ProductionState.Producing
+            Assert.Equal(1, row.ComboProducts.SelectedIndex)
+            Assert.Same(row.ComboProducts.SelectedItem, row.SelectedProduct)
+        Finally
+            fabricModule.Productions.Remove("water")
+        End Try
+    End Sub
 End Class
